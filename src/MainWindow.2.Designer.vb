@@ -1,0 +1,53 @@
+Partial Class MainWindow
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MainPB As PictureBox
+    Friend WithEvents XcoordL As Label
+    Friend WithEvents MagL As Label
+    Friend WithEvents PallettePB As PictureBox
+    Friend WithEvents TrackBar1 As TrackBar
+    Friend WithEvents Label6 As Label
+    Friend WithEvents TrackBar2 As TrackBar
+    Friend WithEvents Label7 As Label
+    Friend WithEvents ResetBUT As Button
+    Friend WithEvents LocationComboBox As ComboBox
+    Friend WithEvents Button3 As Button
+    Friend WithEvents Button4 As Button
+    Friend WithEvents Button5 As Button
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents PalletteComboBox As ComboBox
+    Friend WithEvents Button1 As Button
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents Button6 As Button
+    Friend WithEvents Button7 As Button
+    Friend WithEvents Button8 As Button
+    Friend WithEvents ComplementaryCB As CheckBox
+    Friend WithEvents LoResBUT As Button
+    Friend WithEvents SaveFileDialog1 As SaveFileDialog
+    Friend WithEvents DepthCB As CheckBox
+    Friend WithEvents LakePB As PictureBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents MirrorCB As CheckBox
+    Friend WithEvents RepeatCB As CheckBox
+    Friend WithEvents Button10 As Button
+    Friend WithEvents LabelsCB As CheckBox
+    Friend WithEvents RedrawBUT As Button
+    Friend WithEvents MagTB As TextBox
+    Friend WithEvents YcoordTB As TextBox
+    Friend WithEvents XcoordTB As TextBox
+    Friend WithEvents YcoordL As Label
+    Friend WithEvents Button12 As Button
+    Friend WithEvents Label10 As Label
+    Friend WithEvents StretchCB As CheckBox
+    Friend WithEvents JuliaPB As PictureBox
+    Friend WithEvents BandedCB As CheckBox
+    Friend WithEvents Button13 As Button
+    Friend WithEvents EmbossedCB As CheckBox
+    Friend WithEvents MandelbrotRB As RadioButton
+    Friend WithEvents JuliaRB As RadioButton
+    Friend WithEvents AlgorithmPanel As GroupBox
+    Friend WithEvents AlgorithmComboBox As ComboBox
+    Friend WithEvents ryNUD As NumericUpDown
+    Friend WithEvents ryLB As Label
+End Class

@@ -1,0 +1,52 @@
+Partial Class MainWindow
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents rxNUD As NumericUpDown
+    Friend WithEvents rxLB As Label
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents ProgressBar1 As ProgressBar
+    Friend WithEvents ThreeDimCB As CheckBox
+    Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
+    Friend WithEvents Timer1 As Timer
+    Friend WithEvents Button14 As Button
+    Friend WithEvents BackgroundWorker2 As System.ComponentModel.BackgroundWorker
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label4 As Label
+    Friend WithEvents GridCB As CheckBox
+    Friend WithEvents SmoothCB As CheckBox
+    Friend WithEvents Info As Label
+    Friend WithEvents ChaosMapCB As CheckBox
+    Friend WithEvents BackBUT As Button
+    Friend WithEvents ZoomInBUT As Button
+    Friend WithEvents MaxDepthNUD As NumericUpDown
+    Friend WithEvents ProgressBar2 As ProgressBar
+    Friend WithEvents ZoomOutBUT As Button
+    Friend WithEvents BothcpRB As RadioButton
+    Friend WithEvents SecondcpRB As RadioButton
+    Friend WithEvents FirstcpRB As RadioButton
+    Friend WithEvents MultipleColourCB As CheckBox
+    Friend WithEvents RichTextBox1 As RichTextBox
+    Friend WithEvents ContoursCB As CheckBox
+    Friend WithEvents NumericUpDown4 As NumericUpDown
+    Friend WithEvents Label12 As Label
+    Friend WithEvents ManJulPanel As Panel
+    Friend WithEvents HopalongRB As RadioButton
+    Friend WithEvents NewtonRB As RadioButton
+    Friend WithEvents EscapeRB As RadioButton
+    Friend WithEvents InvertCB As CheckBox
+    Friend WithEvents OXNUD As NumericUpDown
+    Friend WithEvents CountRBPanel As Panel
+    Friend WithEvents PeriodRB As RadioButton
+    Friend WithEvents EpsilonRB As RadioButton
+    Friend WithEvents ArgRB As RadioButton
+    Friend WithEvents ModRB As RadioButton
+    Friend WithEvents CountRB As RadioButton
+    Friend WithEvents SwapXYCB As CheckBox
+    Friend WithEvents FlipXCB As CheckBox
+    Friend WithEvents FlipYCB As CheckBox
+    Friend WithEvents OYNUD As NumericUpDown
+    Friend WithEvents OXLB As Label
+    Friend WithEvents OYLB As Label
+    Friend WithEvents InvertCBPanel As Panel
+    Friend WithEvents SquareCB As CheckBox
+End Class

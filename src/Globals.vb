@@ -186,7 +186,7 @@ Public Class ComplexNumber
     ''' negative real axis gives +pi and the origin gives 0. A NaN input fails every comparison and
     ''' reaches Case Else, which also gives 0.
     ''' </summary>
-    Public Shared Function ArcTan(ByVal x, ByVal y)
+    Public Shared Function ArcTan(ByVal x As Double, ByVal y As Double)
         Dim [case] As Boolean = True
         Select Case [case]
             Case x = 0 And y > 0
@@ -307,3 +307,41 @@ Public Structure Location
     End Function
 
 End Structure
+
+Public Enum Modes
+    Mandelbrot = 0
+    Newton_Raphson = 1
+    Hopalong = 2
+End Enum
+
+Public Enum Algorithms
+    Mandelbrot_Cubed = 0
+    Phoenix = 1
+    Mandelbrot_Squared = 2
+    Lambda = 3
+    Mandelbrot_Quartic = 4
+    Mandelbrot_N = 5
+    Feather_N = 6
+    Tricorn = 7
+    Tricorn_N = 8
+    Log_w = 9
+    Mandelbrot_wth = 10
+    Mandelbrot_e_to_w = 11
+    E_to_w = 12
+    Sine = 13
+    Cosine = 14
+    Inverse_Sine = 15
+    Inverse_Cosine = 16
+End Enum
+
+Public Enum AlgorithmNumber
+    Newtonfractal = 16
+End Enum
+
+Public Module ColourFunctions
+    Public Enum DisplayOptionNumber
+        ShowSlope = &H20
+        Contour = &H8000
+        ShowGradient = &H400000
+    End Enum
+End Module

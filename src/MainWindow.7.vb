@@ -288,11 +288,11 @@ Partial Public Class MainWindow
         Select Case M
             '  In next three cases Application.Startup has to be set in debug
             Case 0
-                fname = Application.StartupPath & "\Mandelbrot Explorer List Of Locations (1).txt"
+                fname = Application.StartupPath & "\Mandelbrot Explorer List of Locations (1).txt"
             Case 1
-                fname = Application.StartupPath & "\Mandelbrot Explorer List Of Locations (2).txt"
+                fname = Application.StartupPath & "\Mandelbrot Explorer List of Locations (2).txt"
             Case 2
-                fname = Application.StartupPath & "\Mandelbrot Explorer List Of Locations (3).txt"
+                fname = Application.StartupPath & "\Mandelbrot Explorer List of Locations (3).txt"
         End Select
 
 
@@ -377,7 +377,7 @@ Partial Public Class MainWindow
 
     End Sub
 
-    Private Sub SetColourList()
+    Friend Sub SetColourList()
         'Size the colour list
         ReDim CurrentPallette.Colourlist(0 To CurrentPallette.Ncolourlevels)
 
@@ -489,7 +489,7 @@ Partial Public Class MainWindow
         ' The snapshot is taken before the dialog opens so that Cancel can restore it. The restore
         ' clones it again, which leaves OldPallette intact.
         OldPallette = CType(CurrentPallette.Clone(), Pallette)
-        If Dialog1.ShowDialog() = DialogResult.OK Then
+        If Dialog1.ShowDialog(Me) = DialogResult.OK Then
             'OK, if the dialog is exited with the OK button
             CurrentPallette = Dialog1.EditPallette
             PalletteComboBox.Text = CurrentPallette.Name

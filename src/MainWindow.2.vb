@@ -154,7 +154,7 @@ Partial Public Class MainWindow
 
             ' Right shift of a negative Integer keeps the sign, so the And &H7 keeps only the
             ' three flag bits. &HE0000000 >> 29 is -1, which masks to 7.
-            CritPntsFlag = (.AlgorithmOptions >> 29) And &H7
+            CritPntsFlag = (.DisplayOptions >> 29) And &H7
 
             ' A record with none of these bits set is treated as first critical point only.
             If CritPntsFlag = 0 Then CritPntsFlag = 1

@@ -44,8 +44,8 @@ Partial Public Class MainWindow
         'Bail out value
         bound = 10000.0
 
-        ' Only the low 8 bits pick the case. Values with no Case, such as 15, leave i at 0 and
-        ' return 1 << 30. The parameters A to D and Mag come from CurrentLocation, not from loc.
+        ' Only the low 8 bits pick the case. Values with no Case leave i at 0 and return 1 <<
+        ' 30. The parameters A to D and Mag come from CurrentLocation, not from loc.
         Dim algorithm As Integer = loc.Algorithm And &HFF
         loc.Epsilon = 10000.0F
         loc.Upsilon = 10000.0F
@@ -757,7 +757,7 @@ Partial Public Class MainWindow
                 Loop Until ComplexNumber.SqModulus(z) > bound
                 slowZone = True
 
-            Case 16
+            Case 15
 
                 ' Newton for exp(z**A - 1) - 1
 

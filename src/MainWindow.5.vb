@@ -9,7 +9,7 @@ Partial Public Class MainWindow
     '****************************************** Support Functions *******************************************
     '********************************************************************************************************
 
-    Private Function Atan(x, y)
+    Private Function Atan(x As Double, y As Double)
         ' Quadrant-aware angle of (x, y), with x first, in the range (-PI, PI]. The origin gives
         ' 0.
         Select Case True

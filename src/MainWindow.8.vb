@@ -46,7 +46,7 @@ Partial Public Class MainWindow
             ' ignored. This is the Euclidean length of the change towards the left and upper
             ' neighbours. Example: 100 against 97 and 96 gives Sqrt(9 + 16) = 5, which returns 16
             ' * 5 + 1 = 81.
-            iy = Sqrt((ix - (hrbuffer(x - 1, y) And &HFFFFFF)) ^ 2 + (ix - (hrbuffer(x, y - 1) And &HFFFFFF)) ^ 2)
+            iy = Math.Sqrt((ix - (hrbuffer(x - 1, y) And &HFFFFFF)) ^ 2 + (ix - (hrbuffer(x, y - 1) And &HFFFFFF)) ^ 2)
             ' Steps under 2 are flattened to 0, so a flat area still returns 1, not 0. Only a zero
             ' cell returns 0.
             If Abs(iy) < 2 Then iy = 0
@@ -352,9 +352,10 @@ Partial Public Class MainWindow
     Private Sub CPbutton_CheckedChanged(sender As Object, e As EventArgs) Handles SecondcpRB.CheckedChanged, BothcpRB.CheckedChanged, FirstcpRB.CheckedChanged
         If AbortInterruptFlag Then Exit Sub
         SetCritPntsFlag()
-        ' The critical-point choice lives in bits 29-31. The mask keeps bits 0-28 of the other
-        ' options. Flag 7 fills all three bits, which makes the value negative as an Integer.
-        CurrentLocation.AlgorithmOptions = (CurrentLocation.AlgorithmOptions And &H1FFFFFFF) Or _
+        ' The critical-point choice lives in bits 29-31 of DisplayOptions, where
+        ' SetCurrentLocationFlags records it. The mask keeps bits 0-28 of the other options. Flag
+        ' 7 fills all three bits, which makes the value negative as an Integer.
+        CurrentLocation.DisplayOptions = (CurrentLocation.DisplayOptions And &H1FFFFFFF) Or _
              (CritPntsFlag << 29)
         ResetBuffer(0, 0, bmsize, bmsize)
         StartBackgroundWorker()
@@ -519,7 +520,6 @@ Partial Public Class MainWindow
             Label3.Hide()
             Label4.Hide()
             .AlgorithmName = AlgorithmComboBox.Text
-            ' Clearing the options also clears the critical-point bits 29-31.
             .AlgorithmOptions = 0
             If .Mode = 1 Then .DisplayOptions = .DisplayOptions Or &H4
             ResetAlgorithm(.Mode, .Algorithm)
@@ -527,6 +527,143 @@ Partial Public Class MainWindow
         Redraw()
     End Sub
 
+
+    ''' <summary>
+    ''' Offers the Second CP and All CP's buttons only to formulas with more than one critical point.
+    ''' </summary>
+    Private Sub EnablecpRBs(ByVal f As Boolean)
+        SecondcpRB.Enabled = f
+        BothcpRB.Enabled = f
+        If Not f Then FirstcpRB.Checked = True
+        SetCritPntsFlag()
+    End Sub
+
+
+    ''' <summary>
+    ''' Sets the starting view and parameters of formula A (its low byte) in mode M, and shows them.
+    ''' </summary>
+    Private Sub ResetAlgorithm(ByVal M As Integer, ByVal A As Integer)
+        AbortInterruptFlag = True
+        With CurrentLocation
+            .OriginX = 0 : .OriginY = 0 : .Mag = 1
+            .ParameterA = 0 : .ParameterB = 0 : .ParameterC = 0 : .ParameterD = 0
+            ' UpdateLocationBoxes shows the depth as a power of two, so it must not be 0.
+            .DepthLimit = CInt(2 ^ MaxDepthNUD.Value)
+            Select Case M
+                Case 0 'Escape: R = A + iB, and C + iD is added to c
+                    Select Case A And &HFF
+                        Case 0 : .OriginX = -0.5
+                        Case 1 : .ParameterA = 3
+                        Case 2 : .ParameterA = 1 : .OriginX = 0.25
+                        Case 3 : .ParameterA = 3 : .Mag = 0.75
+                        Case 4 : .ParameterA = 1.5 : .Mag = 0.75
+                        Case 5 : .ParameterA = 1 : .Mag = 0.5
+                        Case 6 : .ParameterA = 0.25 : .Mag = 0.5
+                        Case 7 : .ParameterA = 0.05 : .OriginX = -0.5
+                        Case 8 : .ParameterA = 1 : .Mag = 0.5
+                        Case 9 : .ParameterA = 1 : .Mag = 0.5
+                        Case 10 : .Mag = 0.5
+                        Case 11 : .ParameterA = 1 : .Mag = 0.5
+                        Case 12 : .Mag = 0.5
+                        Case 13 : .Mag = 0.5
+                        Case 14 : .Mag = 0.5
+                        Case 15 : .ParameterA = 3 : .ParameterB = 1 : .Mag = 0.5
+                        Case AlgorithmNumber.Newtonfractal
+                            ' The Newton map of z³ - 1: (2z³ + 1) / (3z²).
+                            K1 = New Single() {1, 0, 0, 2, 0, 0}
+                            K2 = New Single() {0, 0, 3, 0, 0, 0}
+                            .Mag = 0.005
+                    End Select
+                Case 1 'N-R: R, S, T, N, M as each formula reads A to C; D twists the step
+                    Select Case A And &HFF
+                        Case 0 : .ParameterA = 1
+                        Case 1 : .ParameterA = 4
+                        Case 2 : .ParameterA = 1 : .ParameterB = -1
+                        Case 3 : .ParameterA = 3 : .ParameterB = 2
+                        Case 4 : .ParameterA = 3 : .ParameterB = 2 : .ParameterC = 1
+                        Case 5, 6, 7 : .ParameterA = 3 : .ParameterB = 1
+                        Case 8 : .Mag = 0.5
+                        Case 9 : .ParameterA = 0.5 : .Mag = 0.5
+                        Case 10 : .ParameterA = 2 : .Mag = 0.5
+                        Case 11 : .ParameterA = 1 : .Mag = 0.5
+                        Case 12 : .ParameterA = 1 : .Mag = 0.25
+                        Case 13, 15 : .ParameterA = 3
+                        Case 14 : .ParameterA = 2
+                    End Select
+                Case 2 'Hopalong: a, b, c, d
+                    Select Case A And &HFF
+                        Case 0 : .ParameterA = -1.4 : .ParameterB = 0.3 : .Mag = 1.3
+                        Case 1 : .ParameterA = 2.75 : .ParameterB = -0.2
+                        Case 2 : .ParameterA = 0.9 : .ParameterB = 1.1 : .ParameterC = -1.6 : .OriginX = -0.1 : .OriginY = 0.4 : .Mag = 1.9
+                        Case 3 : .ParameterA = -1.4 : .ParameterB = 1.6 : .ParameterC = 1 : .ParameterD = 0.7 : .OriginX = 0.3 : .OriginY = 0.1
+                        Case 4 : .ParameterA = -1.8 : .ParameterB = 0.8 : .ParameterC = 0.7 : .ParameterD = 0.8 : .OriginY = -1.5 : .Mag = 0.8
+                        Case 5 : .ParameterA = -1.9 : .ParameterB = -0.9 : .OriginX = 1 : .OriginY = -0.8 : .Mag = 0.85
+                        Case 6 : .ParameterA = 0.9 : .ParameterC = -1.8 : .ParameterD = -1.3
+                        Case 7 : .ParameterA = 1 : .ParameterB = -0.7 : .ParameterC = -1.8 : .ParameterD = -0.5 : .Mag = 1.1
+                        Case 8 : .ParameterA = 1.7 : .ParameterB = -1.4 : .ParameterC = 1.8 : .ParameterD = -0.7 : .OriginY = -0.8 : .Mag = 0.75
+                        Case 9 : .ParameterA = 1.9 : .ParameterB = -1.6 : .ParameterC = -1.9 : .ParameterD = 0.9 : .OriginY = 0.9 : .Mag = 0.9
+                        Case 10 : .ParameterA = 1.8 : .ParameterB = 1.3 : .ParameterC = -0.8 : .ParameterD = -1.7 : .OriginY = 1 : .Mag = 1.3
+                        Case 11 : .ParameterA = -1.9 : .ParameterB = 0.6 : .ParameterC = 1.4 : .ParameterD = -0.8 : .OriginY = 1 : .Mag = 1.3
+                        Case 12 : .ParameterA = 1.5 : .ParameterB = -0.3 : .ParameterD = -0.8 : .OriginY = 0.5 : .Mag = 0.75
+                        Case 13 : .ParameterA = -0.7 : .ParameterB = 1.3 : .ParameterC = -2 : .ParameterD = 0.4
+                        Case 14 : .ParameterA = -1.9 : .ParameterB = 0.8 : .ParameterC = -0.9 : .ParameterD = 1.3 : .OriginY = 0.85
+                        Case 15 : .ParameterA = -0.4 : .ParameterB = -2 : .ParameterC = 2 : .ParameterD = -0.9 : .OriginY = 0.9 : .Mag = 1.4
+                        Case 16 : .ParameterA = -1.7 : .ParameterB = 1.1 : .ParameterC = -1.4 : .ParameterD = -1.7 : .OriginY = -0.25 : .Mag = 2
+                    End Select
+            End Select
+            EnablecpRBs(M = 0 And Array.IndexOf({3, 4, 5, 6, 7, 8, 11, 12, 14}, A And &HFF) >= 0)
+        End With
+        ' The Hopalong basin is computed and coloured only while the Basin box is checked.
+        PlotBasinFlag = M <> 2 Or BasinCB.Checked
+        GetRvalues()
+        UpdateLocationBoxes(False)
+        AbortInterruptFlag = False
+    End Sub
+
+
+    Private Sub BasinCB_CheckedChanged(sender As Object, e As EventArgs) Handles BasinCB.CheckedChanged
+        If AbortInterruptFlag Then Exit Sub
+        PlotBasinFlag = BasinCB.Checked
+        Redraw()
+    End Sub
+
+
+    ''' <summary>
+    ''' While Rotate is checked, each tick turns the attractor a step and repaints it.
+    ''' </summary>
+    Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
+        If Not RotateCB.Checked Or BackgroundWorkerRunning Then Exit Sub
+        theta += 0.02
+        RedrawBitmap()
+        MainPB.Invalidate()
+    End Sub
+
+
+    ''' <summary>
+    ''' The help button brings the help text in front of the picture; the button again, or a click
+    ''' on the text, puts it back behind.
+    ''' </summary>
+    Private Sub HelpButton14_Click(sender As Object, e As EventArgs) Handles Button14.Click, RichTextBox1.Click
+        ShowHelp = Not ShowHelp And sender Is Button14
+        If ShowHelp Then
+            RichTextBox1.BringToFront() : Button14.BringToFront()
+        Else
+            RichTextBox1.SendToBack()
+        End If
+    End Sub
+
+
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        ' The title, author and version show over the picture only at start.
+        Label3.Hide() : Label4.Hide() : Label12.Hide()
+        Timer1.Stop()
+    End Sub
+
+
+    Private Sub ParameterNUD_ValueChanged(sender As Object, e As EventArgs) Handles rxNUD.ValueChanged, ryNUD.ValueChanged, OXNUD.ValueChanged, OYNUD.ValueChanged
+        If AbortInterruptFlag Then Exit Sub
+        Redraw()
+    End Sub
 
 
 End Class

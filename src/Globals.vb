@@ -218,12 +218,12 @@ Public Structure Pallette
     Public IterationColour As Color
     ''' <summary>
     ''' Gives the copy its own Colourlist array. A plain structure copy would share one array, so
-    ''' editing the copy's colours would change the original too. Entries 0 to Ncolourlevels-1 are
+    ''' editing the copy's colours would change the original too. Entries 0 to Ncolourlevels are
     ''' copied.
     ''' </summary>
     Public Function Clone()
         Dim P As New Pallette(Ncolourlevels, CtrlPointString, IterationColour)
-        For n = 0 To Ncolourlevels - 1
+        For n = 0 To Ncolourlevels
             P.Colourlist(n) = Colourlist(n)
         Next
         Return P

@@ -561,7 +561,10 @@ Partial Public Class MainWindow
             Exit Sub
         End If
 
+        ' Under Mono, removing the selected item raises SelectedIndexChanged with index -1.
+        AbortInterruptFlag = True
         PalletteComboBox.Items().Remove(PalletteComboBox.Text)
+        AbortInterruptFlag = False
 
         'Delete pallette from list and Update list
         If (j < NPallettes - 1) Then

@@ -1,0 +1,74 @@
+Public Class LocationTests
+
+    Private ReadOnly EscapeFile As String = Path.Combine(Application.StartupPath, "Mandelbrot Explorer List of Locations (1).txt")
+
+    Private Sub CloseMessage(f As Form)
+        f.Close()
+    End Sub
+
+    Private Sub Choose(w As MainWindow, name As String)
+        w.LocationComboBox.SelectedItem = name
+        WaitDrawn(w)
+    End Sub
+
+    <Fact>
+    Public Sub AddedLocationComesBackWithItsViewAndCriticalPoints()
+        KeepingFiles(
+            Sub()
+                Dim w As MainWindow = Open()
+                w.AlgorithmComboBox.SelectedIndex = 3
+                WaitDrawn(w)
+                w.BothcpRB.Checked = True
+                WaitDrawn(w)
+                w.ZoomInBUT.PerformClick()
+                WaitDrawn(w)
+                Dim spot As Bitmap = Picture(w)
+                w.LocationComboBox.Text = "Cubic spot"
+                Answering(Sub() w.Button3.PerformClick(), AddressOf CloseMessage)
+                Assert.Contains("Cubic spot", File.ReadAllLines(EscapeFile))
+                Choose(w, "Default")
+                Assert.Equal("-0.5", w.XcoordTB.Text)
+                Assert.True(w.FirstcpRB.Checked)
+                Choose(w, "Cubic spot")
+                Assert.Equal("6", w.MagTB.Text)
+                Assert.Equal(3, w.AlgorithmComboBox.SelectedIndex)
+                Assert.True(w.BothcpRB.Checked)
+                Assert.Equal(0.0, Changed(spot, Picture(w)))
+                ' Replace writes the current view under the name.
+                w.ZoomOutBUT.PerformClick()
+                WaitDrawn(w)
+                Answering(Sub() w.Button4.PerformClick(), AddressOf CloseMessage)
+                Choose(w, "Default")
+                Choose(w, "Cubic spot")
+                Assert.Equal("0.75", w.MagTB.Text)
+                ' Remove takes it out of the file.
+                w.LocationComboBox.Text = "Cubic spot"
+                Answering(Sub() w.Button5.PerformClick(), AddressOf CloseMessage)
+                Assert.DoesNotContain("Cubic spot", File.ReadAllLines(EscapeFile))
+                w.EscapeRB.Checked = False
+                w.NewtonRB.Checked = True
+                WaitDrawn(w)
+                w.EscapeRB.Checked = True
+                WaitDrawn(w)
+                Assert.DoesNotContain("Cubic spot", w.LocationComboBox.Items.Cast(Of String))
+                w.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RefusalsLeaveTheFile()
+        KeepingFiles(
+            Sub()
+                Dim w As MainWindow = Open()
+                Dim original As String = File.ReadAllText(EscapeFile)
+                For Each refused In {({"Default", "Add"}), ({"Nowhere", "Replace"}), ({"Nowhere", "Remove"}), ({"Default", "Remove"})}
+                    w.LocationComboBox.Text = refused(0)
+                    Dim button As Button = If(refused(1) = "Add", w.Button3, If(refused(1) = "Replace", w.Button4, w.Button5))
+                    Assert.Equal(1, Answering(Sub() button.PerformClick(), AddressOf CloseMessage))
+                    Assert.Equal(original, File.ReadAllText(EscapeFile))
+                Next
+                w.Close()
+            End Sub)
+    End Sub
+
+End Class

@@ -1,0 +1,93 @@
+Public Class PaletteTests
+
+    Private ReadOnly PaletteFile As String = Path.Combine(Application.StartupPath, "Mandelbrot Explorer List of Pallettes.txt")
+
+    Private Sub CloseMessage(f As Form)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingAPaletteRecoloursAndTheStripSetsTheOrbitColour()
+        Dim w As MainWindow = Open()
+        Dim plain As Bitmap = Picture(w)
+        Dim strip As Bitmap = Picture(w.PallettePB)
+        ' With Ctrl held only the palette views change.
+        Dim p As Point = w.PalletteComboBox.PointToScreen(New Point(5, 5))
+        Xdo("mousemove " & p.X & " " & p.Y)
+        Xdo("keydown ctrl")
+        w.PalletteComboBox.SelectedItem = "16 Colour"
+        Xdo("keyup ctrl")
+        Assert.Equal(0.0, Changed(plain, Picture(w)))
+        Assert.True(Changed(strip, Picture(w.PallettePB)) > 0.3)
+        w.PalletteComboBox.SelectedItem = "Default"
+        w.PalletteComboBox.SelectedItem = "16 Colour"
+        Pump(0.3)
+        Assert.True(Changed(plain, Picture(w)) > 0.3)
+        ' A click on the strip's third band makes its colour the orbit colour, shown in the lake square.
+        ClickAt(w.PallettePB, 40, 16)
+        Assert.Equal(Color.FromArgb(0, 200, 200), Picture(w.LakePB).GetPixel(8, 12))
+        w.Close()
+    End Sub
+
+    <Fact>
+    Public Sub EditorOkAppliesAndCancelRestores()
+        KeepingFiles(
+            Sub()
+                Dim w As MainWindow = Open()
+                Dim plain As Bitmap = Picture(w)
+                Dim strip As Bitmap = Picture(w.PallettePB)
+                Answering(Sub() w.Button1.PerformClick(),
+                          Sub(f)
+                              Dim d As Dialog1 = f
+                              Assert.Equal("Default", d.NameTB.Text)
+                              Assert.Equal("1024", d.LevelsCB.Text)
+                              d.NameTB.Text = "Reds"
+                              d.LevelsCB.Text = "256"
+                              d.PointsTB.Text = "0,0,0,0;1,255,0,0;128,60,0,0;"
+                              d.OK_Button.PerformClick()
+                          End Sub)
+                Assert.Equal("Reds", w.PalletteComboBox.Text)
+                Dim red As Bitmap = Picture(w)
+                Assert.True(Changed(plain, red) > 0.3)
+                Assert.True(Changed(strip, Picture(w.PallettePB)) > 0.3)
+                Assert.Equal(2, Answering(Sub() w.Button7.PerformClick(), AddressOf CloseMessage) + 1)
+                Assert.Contains("256:Reds", File.ReadAllLines(PaletteFile))
+                Answering(Sub() w.Button1.PerformClick(), Sub(f) CType(f, Dialog1).Cancel_Button.PerformClick())
+                Assert.Equal(0.0, Changed(red, Picture(w)))
+                w.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AddReplaceRemoveAndRefusals()
+        KeepingFiles(
+            Sub()
+                Dim w As MainWindow = Open()
+                Dim original As String = File.ReadAllText(PaletteFile)
+                ' Refusals: a taken name for Add, an unknown name for Replace and Remove, and Default.
+                For Each refused In {({"Default", "Add"}), ({"Nowhere", "Replace"}), ({"Nowhere", "Remove"}), ({"Default", "Remove"})}
+                    w.PalletteComboBox.Text = refused(0)
+                    Dim button As Button = If(refused(1) = "Add", w.Button7, If(refused(1) = "Replace", w.Button8, w.Button6))
+                    Assert.Equal(1, Answering(Sub() button.PerformClick(), AddressOf CloseMessage))
+                    Assert.Equal(original, File.ReadAllText(PaletteFile))
+                Next
+                w.PalletteComboBox.Text = "Copy"
+                Answering(Sub() w.Button7.PerformClick(), AddressOf CloseMessage)
+                Assert.Contains("1024:Copy", File.ReadAllLines(PaletteFile))
+                w.PalletteComboBox.SelectedItem = "16 Colour"
+                TypeInto(w.PalletteComboBox, "Copy")
+                Answering(Sub() w.Button8.PerformClick(), AddressOf CloseMessage)
+                Assert.Contains("16:Copy", File.ReadAllLines(PaletteFile))
+                w.Close()
+                ' The list is read back at the next start.
+                w = Open()
+                Assert.Contains("Copy", w.PalletteComboBox.Items.Cast(Of String))
+                w.PalletteComboBox.Text = "Copy"
+                Answering(Sub() w.Button6.PerformClick(), AddressOf CloseMessage)
+                Assert.DoesNotContain("16:Copy", File.ReadAllLines(PaletteFile))
+                Assert.DoesNotContain("Copy", w.PalletteComboBox.Items.Cast(Of String))
+                w.Close()
+            End Sub)
+    End Sub
+
+End Class

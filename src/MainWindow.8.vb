@@ -555,7 +555,7 @@ Partial Public Class MainWindow
                         Case 0 : .OriginX = -0.5
                         Case 1 : .ParameterA = 3
                         Case 2 : .ParameterA = 1 : .OriginX = 0.25
-                        Case 3 : .ParameterA = 3 : .Mag = 0.75
+                        Case 3 : .ParameterA = 0.75 : .Mag = 1.5
                         Case 4 : .ParameterA = 1.5 : .Mag = 0.75
                         Case 5 : .ParameterA = 1 : .Mag = 0.5
                         Case 6 : .ParameterA = 0.25 : .Mag = 0.5

@@ -30,7 +30,7 @@ Public Class LocationTests
                 Assert.Equal("-0.5", w.XcoordTB.Text)
                 Assert.True(w.FirstcpRB.Checked)
                 Choose(w, "Cubic spot")
-                Assert.Equal("6", w.MagTB.Text)
+                Assert.Equal("12", w.MagTB.Text)
                 Assert.Equal(3, w.AlgorithmComboBox.SelectedIndex)
                 Assert.True(w.BothcpRB.Checked)
                 Assert.Equal(0.0, Changed(spot, Picture(w)))
@@ -40,7 +40,7 @@ Public Class LocationTests
                 Answering(Sub() w.Button4.PerformClick(), AddressOf CloseMessage)
                 Choose(w, "Default")
                 Choose(w, "Cubic spot")
-                Assert.Equal("0.75", w.MagTB.Text)
+                Assert.Equal("1.5", w.MagTB.Text)
                 ' Remove takes it out of the file.
                 w.LocationComboBox.Text = "Cubic spot"
                 Answering(Sub() w.Button5.PerformClick(), AddressOf CloseMessage)

@@ -223,6 +223,7 @@ Public Structure Pallette
     ''' </summary>
     Public Function Clone()
         Dim P As New Pallette(Ncolourlevels, CtrlPointString, IterationColour)
+        P.Name = Name
         For n = 0 To Ncolourlevels
             P.Colourlist(n) = Colourlist(n)
         Next

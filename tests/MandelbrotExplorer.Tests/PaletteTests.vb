@@ -36,11 +36,11 @@ Public Class PaletteTests
                 Dim w As MainWindow = Open()
                 Dim plain As Bitmap = Picture(w)
                 Dim strip As Bitmap = Picture(w.PallettePB)
+                Dim shown As New List(Of String)
                 Answering(Sub() w.Button1.PerformClick(),
                           Sub(f)
                               Dim d As Dialog1 = f
-                              Assert.Equal("Default", d.NameTB.Text)
-                              Assert.Equal("1024", d.LevelsCB.Text)
+                              shown.Add(d.NameTB.Text & " " & d.LevelsCB.Text)
                               d.NameTB.Text = "Reds"
                               d.LevelsCB.Text = "256"
                               d.PointsTB.Text = "0,0,0,0;1,255,0,0;128,60,0,0;"
@@ -52,7 +52,14 @@ Public Class PaletteTests
                 Assert.True(Changed(strip, Picture(w.PallettePB)) > 0.3)
                 Assert.Equal(2, Answering(Sub() w.Button7.PerformClick(), AddressOf CloseMessage) + 1)
                 Assert.Contains("256:Reds", File.ReadAllLines(PaletteFile))
-                Answering(Sub() w.Button1.PerformClick(), Sub(f) CType(f, Dialog1).Cancel_Button.PerformClick())
+                For i As Integer = 1 To 2
+                    Answering(Sub() w.Button1.PerformClick(),
+                              Sub(f)
+                                  shown.Add(CType(f, Dialog1).NameTB.Text)
+                                  CType(f, Dialog1).Cancel_Button.PerformClick()
+                              End Sub)
+                Next
+                Assert.Equal({"Default 1024", "Reds", "Reds"}, shown)
                 Assert.Equal(0.0, Changed(red, Picture(w)))
                 w.Close()
             End Sub)

@@ -2,10 +2,6 @@ Public Class LocationTests
 
     Private ReadOnly EscapeFile As String = Path.Combine(Application.StartupPath, "Mandelbrot Explorer List of Locations (1).txt")
 
-    Private Sub CloseMessage(f As Form)
-        f.Close()
-    End Sub
-
     Private Sub Choose(w As MainWindow, name As String)
         w.LocationComboBox.SelectedItem = name
         WaitDrawn(w)
@@ -60,13 +56,7 @@ Public Class LocationTests
         KeepingFiles(
             Sub()
                 Dim w As MainWindow = Open()
-                Dim original As String = File.ReadAllText(EscapeFile)
-                For Each refused In {({"Default", "Add"}), ({"Nowhere", "Replace"}), ({"Nowhere", "Remove"}), ({"Default", "Remove"})}
-                    w.LocationComboBox.Text = refused(0)
-                    Dim button As Button = If(refused(1) = "Add", w.Button3, If(refused(1) = "Replace", w.Button4, w.Button5))
-                    Assert.Equal(1, Answering(Sub() button.PerformClick(), AddressOf CloseMessage))
-                    Assert.Equal(original, File.ReadAllText(EscapeFile))
-                Next
+                AssertRefusals(w.LocationComboBox, w.Button3, w.Button4, w.Button5, EscapeFile)
                 w.Close()
             End Sub)
     End Sub

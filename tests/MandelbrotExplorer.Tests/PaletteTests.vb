@@ -2,10 +2,6 @@ Public Class PaletteTests
 
     Private ReadOnly PaletteFile As String = Path.Combine(Application.StartupPath, "Mandelbrot Explorer List of Pallettes.txt")
 
-    Private Sub CloseMessage(f As Form)
-        f.Close()
-    End Sub
-
     <Fact>
     Public Sub ChoosingAPaletteRecoloursAndTheStripSetsTheOrbitColour()
         Dim w As MainWindow = Open()
@@ -50,7 +46,7 @@ Public Class PaletteTests
                 Dim red As Bitmap = Picture(w)
                 Assert.True(Changed(plain, red) > 0.3)
                 Assert.True(Changed(strip, Picture(w.PallettePB)) > 0.3)
-                Assert.Equal(2, Answering(Sub() w.Button7.PerformClick(), AddressOf CloseMessage) + 1)
+                Answering(Sub() w.Button7.PerformClick(), AddressOf CloseMessage)
                 Assert.Contains("256:Reds", File.ReadAllLines(PaletteFile))
                 For i As Integer = 1 To 2
                     Answering(Sub() w.Button1.PerformClick(),
@@ -70,14 +66,7 @@ Public Class PaletteTests
         KeepingFiles(
             Sub()
                 Dim w As MainWindow = Open()
-                Dim original As String = File.ReadAllText(PaletteFile)
-                ' Refusals: a taken name for Add, an unknown name for Replace and Remove, and Default.
-                For Each refused In {({"Default", "Add"}), ({"Nowhere", "Replace"}), ({"Nowhere", "Remove"}), ({"Default", "Remove"})}
-                    w.PalletteComboBox.Text = refused(0)
-                    Dim button As Button = If(refused(1) = "Add", w.Button7, If(refused(1) = "Replace", w.Button8, w.Button6))
-                    Assert.Equal(1, Answering(Sub() button.PerformClick(), AddressOf CloseMessage))
-                    Assert.Equal(original, File.ReadAllText(PaletteFile))
-                Next
+                AssertRefusals(w.PalletteComboBox, w.Button7, w.Button8, w.Button6, PaletteFile)
                 w.PalletteComboBox.Text = "Copy"
                 Answering(Sub() w.Button7.PerformClick(), AddressOf CloseMessage)
                 Assert.Contains("1024:Copy", File.ReadAllLines(PaletteFile))

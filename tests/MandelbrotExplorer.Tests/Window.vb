@@ -122,6 +122,23 @@ Module Window
         Return answered.Count
     End Function
 
+    Sub CloseMessage(f As Form)
+        f.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Each refusal (a taken name for Add, an unknown name for Replace and Remove, and Default for
+    ''' Remove) shows one message and leaves the list file as it was.
+    ''' </summary>
+    Sub AssertRefusals(names As ComboBox, add As Button, replace As Button, remove As Button, list As String)
+        Dim original As String = File.ReadAllText(list)
+        For Each refused In {({"Default", add}), ({"Nowhere", replace}), ({"Nowhere", remove}), ({"Default", remove})}
+            names.Text = refused(0)
+            Assert.Equal(1, Answering(Sub() CType(refused(1), Button).PerformClick(), AddressOf CloseMessage))
+            Assert.Equal(original, File.ReadAllText(list))
+        Next
+    End Sub
+
     ''' <summary>
     ''' Keeps a copy of the data files and puts it back after act, so that each test starts from
     ''' the files the build ships.

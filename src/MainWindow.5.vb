@@ -126,6 +126,7 @@ Partial Public Class MainWindow
         If ThreeDimCB.Checked Then
             LockBitmap(bitmap)
             Array.Clear(rgbvalues, 0, rgbvalues.Length)
+            For i = 3 To rgbvalues.Length - 1 Step 4 : rgbvalues(i) = 255 : Next
             j = bmsize \ 2
             For y = 0 To bmsize - 1
                 ' Perspective scale runs from 0.5 at the top row to about 1 at the bottom, pulling

@@ -745,6 +745,7 @@ Partial Public Class MainWindow
 
             'Clear all to black
             Array.Clear(rgbvalues, 0, rgbvalues.Length)
+            For i = 3 To rgbvalues.Length - 1 Step 4 : rgbvalues(i) = 255 : Next
 
             Dim c As Color
             Dim x0, y0, v As Integer

@@ -148,6 +148,8 @@ Public Class AppearanceTests
             Pump(0.3)
             Dim shown As Bitmap = Picture(w)
             Assert.True(Changed(plain, shown) > 0.0005, box.Text)
+            ' The 3D view shows the set's colours, not a black picture.
+            If box Is w.ThreeDimCB Then Assert.True(Colours(shown) > 10, "3D colours")
             If box Is w.ContoursCB Then
                 w.NumericUpDown4.Value = 20
                 Pump(0.3)

@@ -291,6 +291,7 @@ Partial Public Class MainWindow
             ' TextChanged fires during this assignment, so any handler sees AbortInterruptFlag
             ' True only for this change.
             AbortInterruptFlag = True
+            LocationComboBox.SelectedIndex = -1
             LocationComboBox.Text = "Untitled"
             AbortInterruptFlag = False
 
@@ -325,6 +326,7 @@ Partial Public Class MainWindow
         End If
 
         AbortInterruptFlag = True
+        LocationComboBox.SelectedIndex = -1
         LocationComboBox.Text = "Untitled"
         AbortInterruptFlag = False
         ResetBuffer(0, 0, bmsize, bmsize)
@@ -462,6 +464,7 @@ Partial Public Class MainWindow
                 UpdateLocationBoxes(False)
             End If
             AbortInterruptFlag = True
+            LocationComboBox.SelectedIndex = -1
             LocationComboBox.Text = "Untitled"
             AbortInterruptFlag = False
             bmorigin = New Point(0, 0)

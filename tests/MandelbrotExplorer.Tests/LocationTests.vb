@@ -52,6 +52,18 @@ Public Class LocationTests
     End Sub
 
     <Fact>
+    Public Sub ChoosingTheShownLocationAgainAfterAZoomGoesBack()
+        Dim w As MainWindow = Open()
+        Dim start As Bitmap = Picture(w)
+        ClickAt(w.MainPB, 200, 400)
+        WaitDrawn(w)
+        Choose(w, "Default")
+        Assert.Equal("-0.5", w.XcoordTB.Text)
+        Assert.Equal(0.0, Changed(start, Picture(w)))
+        w.Close()
+    End Sub
+
+    <Fact>
     Public Sub RefusalsLeaveTheFile()
         KeepingFiles(
             Sub()

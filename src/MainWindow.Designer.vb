@@ -180,6 +180,7 @@ Partial Class MainWindow
         Me.PallettePB.Location = New System.Drawing.Point(20, 78)
         Me.PallettePB.Name = "PallettePB"
         Me.PallettePB.Size = New System.Drawing.Size(256, 32)
+        Me.PallettePB.MaximumSize = New System.Drawing.Size(256, 32)
         Me.PallettePB.TabIndex = 5
         Me.PallettePB.TabStop = False
         '

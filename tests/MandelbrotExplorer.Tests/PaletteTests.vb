@@ -22,6 +22,10 @@ Public Class PaletteTests
         ' A click on the strip's third band makes its colour the orbit colour, shown in the lake square.
         ClickAt(w.PallettePB, 40, 16)
         Assert.Equal(Color.FromArgb(0, 200, 200), Picture(w.LakePB).GetPixel(8, 12))
+        ' The strip's last column is the palette's last colour, and a click there leaves the window open.
+        ClickAt(w.PallettePB, w.PallettePB.Width - 1, 16)
+        Assert.Equal(Picture(w.PallettePB).GetPixel(255, 16), Picture(w.LakePB).GetPixel(8, 12))
+        Assert.True(w.Visible)
         w.Close()
     End Sub
 

@@ -163,9 +163,9 @@ Public Class ComplexNumber
 
     Public Shared Function sqroot(ByVal a As ComplexNumber)
         Dim r As Double = Math.Sqrt(a.X * a.X + a.Y * a.Y)
-        ' Real part comes from (|a| + X) / 2 and imaginary part from (|a| - X) / 2. Example: (3,
-        ' 4) has |a| = 5 and gives (2, 1).
-        sqroot = New ComplexNumber(Math.Sqrt((r + a.X) / 2), Math.Sqrt((r - a.X) / 2))                  'Return value needs to be initialised as this is a function
+        ' Real part comes from (|a| + X) / 2 and imaginary part from (|a| - X) / 2, with the sign
+        ' of Y. Example: (3, 4) has |a| = 5 and gives (2, 1), and (3, -4) gives (2, -1).
+        sqroot = New ComplexNumber(Math.Sqrt((r + a.X) / 2), If(a.Y < 0, -1, 1) * Math.Sqrt((r - a.X) / 2))                  'Return value needs to be initialised as this is a function
     End Function
 
     Public Shared Function cuberoot(ByVal a As ComplexNumber)

@@ -467,13 +467,14 @@ Partial Public Class MainWindow
                 Case Algorithms.Lambda
 
                     ' Crit1 is the square root of w = (A + iB)/3 by the half-angle formula, with r
-                    ' = |w|. A = 3, B = 0 gives r = 1 and points (1, 0) and (-1, 0).
+                    ' = |w| and the sign of B. A = 3, B = 0 gives r = 1 and points (1, 0) and
+                    ' (-1, 0).
                     Dim x = CurrentLocation.ParameterA / 3
                     Dim y = CurrentLocation.ParameterB / 3
                     Dim r = Math.Sqrt(x * x + y * y)
 
                     CurrentLocation.Crit1X = Math.Sqrt((r + x) / 2)
-                    CurrentLocation.Crit1Y = Math.Sqrt((r - x) / 2)
+                    CurrentLocation.Crit1Y = If(y < 0, -1, 1) * Math.Sqrt((r - x) / 2)
 
                     CurrentLocation.Crit2X = -CurrentLocation.Crit1X
                     CurrentLocation.Crit2Y = -CurrentLocation.Crit1Y

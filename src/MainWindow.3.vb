@@ -860,11 +860,11 @@ Partial Public Class MainWindow
             If loc.Upsilon < 0.001 Then loc.Upsilon = 0.001
             k = CInt((1.0F / loc.Upsilon)) + 1
         ElseIf (loc.AlgorithmOptions And 64) <> 0 Then  ' Radius
-            If hsq > sqlimit Then
+            ' A NaN modulus, from the origin under inversion, counts as escaped.
+            If hsq > sqlimit Or Double.IsNaN(hsq) Then
                 ' This fixed value marks points that escaped.
                 k = &H20000000
             Else
-                If Double.IsNaN(hsq) Then System.Diagnostics.Debugger.Break()
                 h = Math.Sqrt(hsq)
                 ' Inside points get 256·|z|, so |z| = 1.5 gives 384.
                 k = CInt((256 * h))

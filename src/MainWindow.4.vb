@@ -137,7 +137,6 @@ Partial Public Class MainWindow
 
                     z = CType(ComplexNumber.subtract(z, CType(ComplexNumber.times(twist, ComplexNumber.divide(secondfunc, m)), ComplexNumber)), ComplexNumber)
 
-                    i += 1
                 Loop Until ComplexNumber.SqModulus(z) > bound
 
                 ' This line is reached only when Loop Until ends the loop, because convergence and
@@ -749,7 +748,7 @@ Partial Public Class MainWindow
                         Exit Select
                     End If
 
-                    der = ComplexNumber.divide(CType(ComplexNumber.scale(zr, rA), ComplexNumber), ComplexNumber.square(CType(ComplexNumber.cos(zArg), ComplexNumber)))
+                    der = ComplexNumber.divide(CType(ComplexNumber.scale(zr, rA + 1.0), ComplexNumber), ComplexNumber.square(CType(ComplexNumber.cos(zArg), ComplexNumber)))
 
                     'Newton step
                     z = CType(ComplexNumber.subtract(z, ComplexNumber.divide(ff, der)), ComplexNumber)

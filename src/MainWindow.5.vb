@@ -446,11 +446,10 @@ Partial Public Class MainWindow
     Private Function ReverseCoords(x As Integer, y As Integer, loc As Location, bms As Integer) As PointD
         Dim t As Double
         Dim tempo As Integer
-        ' The swap also complements both values, because Coords2 inverts y after swapping. With no
-        ' flips, the two functions round-trip.
-        If SwapXYCB.Checked Then tempo = x : x = bms - y : y = bms - tempo
-        If FlipXCB.Checked Then x = bms - x
+        ' Coords2's steps are undone in reverse order: the y inversion, the X flip, then the swap.
         If FlipYCB.Checked = False Then y = bms - y
+        If FlipXCB.Checked Then x = bms - x
+        If SwapXYCB.Checked Then tempo = x : x = y : y = tempo
         If loc.AlgorithmOptions And 4 Then
             t = 4 * (x / bms - 0.5) / juliamag + juliaoriginX
             Return New PointD(t, 4 * (y / bms - 0.5) / juliamag + juliaoriginY)

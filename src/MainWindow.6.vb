@@ -436,7 +436,8 @@ Partial Public Class MainWindow
     Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPB.MouseUp
 
         Dim t As Double = 0
-        If BackgroundWorkerRunning Then Return
+        ' A drag let go while a drawing runs is dropped.
+        If BackgroundWorkerRunning Then Dragging = False : Return
 
         If Dragging Then
             Dim dragX, dragY As Integer
@@ -468,19 +469,20 @@ Partial Public Class MainWindow
             LocationComboBox.Text = "Untitled"
             AbortInterruptFlag = False
             bmorigin = New Point(0, 0)
-            ' The flips and swap are applied a second time to the drag that drives the pixel shift
-            ' below.
-            If FlipXCB.Checked Then dragX = -dragX
-            If FlipYCB.Checked Then dragY = -dragY
+            ' The swap and flips are undone, in reverse order, to give back the screen drag that
+            ' drives the pixel shift below.
             If SwapXYCB.Checked Then
                 t = dragX
                 dragX = -dragY
                 dragY = -t
             End If
+            If FlipXCB.Checked Then dragX = -dragX
+            If FlipYCB.Checked Then dragY = -dragY
 
             Select Case True
 
                 Case dragX = 0 And dragY = 0
+                    Dragging = False
                     Return
 
                 Case dragX = 0 And dragY < 0

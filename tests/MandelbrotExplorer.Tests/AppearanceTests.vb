@@ -30,6 +30,17 @@ Public Class AppearanceTests
             WaitDrawn(w)
             Assert.True(Changed(count, Picture(w)) > 0.1, method.Text)
         Next
+        ' With inversion, the pixel at the origin has no inverse; the picture is drawn all the same.
+        w.ModRB.Checked = True
+        w.InvertCB.Checked = True
+        WaitDrawn(w)
+        Dim inverted As Bitmap = Picture(w)
+        w.XcoordTB.Text = "0"
+        w.RedrawBUT.PerformClick()
+        WaitDrawn(w)
+        Assert.True(Changed(inverted, Picture(w)) > 0.1)
+        w.InvertCB.Checked = False
+        w.XcoordTB.Text = "-0.5"
         w.PeriodRB.Checked = True
         WaitDrawn(w)
         Dim period As Bitmap = Picture(w)

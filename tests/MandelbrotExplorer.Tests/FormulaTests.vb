@@ -34,6 +34,56 @@ Public Class FormulaTests
     End Sub
 
     <Fact>
+    Public Sub CriticalPointsTakeTheSignOfB()
+        ' Formula 3 starts from a square root of (A + iB) / 3 and formula 6 from one of A + iB;
+        ' negating B mirrors each picture top to bottom (at magnification 2, where formula 6's
+        ' edge shows).
+        Dim w As MainWindow = Open()
+        For Each formula As Integer In {3, 6}
+            w.AlgorithmComboBox.SelectedIndex = formula
+            WaitDrawn(w)
+            w.MagTB.Text = "2"
+            w.ryNUD.Value = 0.5D
+            WaitDrawn(w)
+            Dim up As Bitmap = Picture(w)
+            w.ryNUD.Value = -0.5D
+            WaitDrawn(w)
+            Dim down As Bitmap = Picture(w)
+            Dim differ As Integer
+            For x As Integer = 0 To 799 Step 10
+                For y As Integer = 10 To 790 Step 10
+                    If up.GetPixel(x, y) <> down.GetPixel(x, 800 - y) Then differ += 1
+                Next
+            Next
+            Assert.True(differ < 20, "formula " & formula & ": " & differ)
+        Next
+        w.Close()
+    End Sub
+
+    <Fact>
+    Public Sub NewtonFormulasCountAndStepRight()
+        Dim w As MainWindow = Open()
+        w.NewtonRB.Checked = True
+        WaitDrawn(w)
+        w.MaxDepthNUD.Value = 5
+        WaitDrawn(w)
+        ' z^R - 1 with R = 3 takes the same steps as z^3 - R with R = 1.
+        Dim cubic As Bitmap = Picture(w)
+        w.AlgorithmComboBox.SelectedIndex = 1
+        WaitDrawn(w)
+        w.rxNUD.Value = 3D
+        WaitDrawn(w)
+        Assert.True(Changed(cubic, Picture(w)) < 0.02)
+        ' tan(z^(R+1)) with R = 0 is tan(z), whose roots draw basins.
+        w.AlgorithmComboBox.SelectedIndex = 14
+        WaitDrawn(w)
+        w.rxNUD.Value = 0D
+        WaitDrawn(w)
+        Assert.True(Colours(Picture(w)) > 1)
+        w.Close()
+    End Sub
+
+    <Fact>
     Public Sub ResetRestoresTheStartingView()
         Dim w As MainWindow = Open()
         w.AlgorithmComboBox.SelectedIndex = 2

@@ -67,6 +67,43 @@ Public Class NavigationTests
         For y As Integer = 0 To 790 Step 10
             Assert.Equal(before.GetPixel(300, y), after.GetPixel(400, y))
         Next
+        ' A Ctrl-click that does not move is no drag, and later clicks zoom again.
+        ClickAt(w.MainPB, 400, 400, 1, "ctrl")
+        ClickAt(w.MainPB, 400, 400)
+        WaitDrawn(w)
+        Assert.Equal("2", w.MagTB.Text)
+        ' So do clicks after a drag let go while a drawing runs.
+        w.MaxDepthNUD.Value = 16
+        w.RedrawBUT.PerformClick()
+        Xdo("mousemove " & p.X & " " & p.Y & " keydown ctrl mousedown 1 mousemove " & p.X + 100 & " " & p.Y & " mouseup 1 keyup ctrl")
+        WaitDrawn(w)
+        w.MaxDepthNUD.Value = 8
+        ClickAt(w.MainPB, 400, 400)
+        WaitDrawn(w)
+        Assert.Equal("4", w.MagTB.Text)
+        w.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SwappedAndFlippedViewZoomsAndPansUnderThePointer()
+        Dim w As MainWindow = Open()
+        w.SwapXYCB.Checked = True
+        WaitDrawn(w)
+        w.FlipXCB.Checked = True
+        WaitDrawn(w)
+        ' With X and Y swapped and X flipped, pixel (300, 200) shows the point (0.5, 0.5).
+        ClickAt(w.MainPB, 300, 200)
+        WaitDrawn(w)
+        Assert.Equal(0.5, Val(w.XcoordTB.Text), 3)
+        Assert.Equal(0.5, Val(w.YcoordTB.Text), 3)
+        Dim before As Bitmap = Picture(w)
+        Dim p As Point = w.MainPB.PointToScreen(New Point(300, 400))
+        Xdo("mousemove " & p.X & " " & p.Y & " keydown ctrl mousedown 1 mousemove " & p.X + 100 & " " & p.Y & " mouseup 1 keyup ctrl")
+        WaitDrawn(w)
+        Dim after As Bitmap = Picture(w)
+        For y As Integer = 0 To 790 Step 10
+            Assert.Equal(before.GetPixel(300, y), after.GetPixel(400, y))
+        Next
         w.Close()
     End Sub
 

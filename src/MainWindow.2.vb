@@ -62,7 +62,7 @@ Partial Public Class MainWindow
                     ' Only Mandelbrot-mode Feather_N and Tricorn get the third point's bit
                     ' &H80000000 too. &HE0000000 is a negative Integer because it holds the sign
                     ' bit.
-                    If CurrentLocation.Mode = Modes.Mandelbrot And (CurrentLocation.Algorithm = Algorithms.Feather_N Or CurrentLocation.Algorithm = Algorithms.Tricorn) Then
+                    If CurrentLocation.Mode = Modes.Mandelbrot And ((CurrentLocation.Algorithm And &HFF) = Algorithms.Feather_N Or (CurrentLocation.Algorithm And &HFF) = Algorithms.Tricorn) Then
 
                         .DisplayOptions = .DisplayOptions Or &HE0000000
 
@@ -212,6 +212,7 @@ Partial Public Class MainWindow
             n += 1
 
         Loop
+        sr.Close()
 
         NPallettes = n
         ' With no entries this becomes ReDim (-1), an empty array.
@@ -317,6 +318,7 @@ Partial Public Class MainWindow
             n += 1
 
         Loop
+        sr.Close()
 
 
         NLocations = n

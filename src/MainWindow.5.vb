@@ -370,6 +370,7 @@ Partial Public Class MainWindow
             DrawLobeLabel("3:4", -0.025, 0.741, 0.8, hrflag)
             DrawLobeLabel("3:2›1²", -0.225, 0.751, 0.6, hrflag)
         End If
+        font.Dispose()
 
     End Sub
 
@@ -394,16 +395,17 @@ Partial Public Class MainWindow
         m *= CurrentLocation.Mag
         If hrflag Then
             m *= 2
-            If m < 4 Then Exit Sub
+            If m < 4 Then Brush.Dispose() : format.Dispose() : Exit Sub
             font = New Font("TimesNewRoman", m)
             cr = New Rectangle(hrCoords(x, y), New Size(0, 0))
             hrbitmapgraphics.DrawString(Label, font, Brush, cr, format)
         Else
-            If m < 4 Then Exit Sub
+            If m < 4 Then Brush.Dispose() : format.Dispose() : Exit Sub
             font = New Font("TimesNewRoman", m)
             cr = New Rectangle(Coords2(x, y, CurrentLocation, bmsize), New Size(0, 0))
             bitmapgraphics.DrawString(Label, font, Brush, cr, format)
         End If
+        font.Dispose() : Brush.Dispose() : format.Dispose()
     End Sub
 
     Private Function hrCoords(p As Double, q As Double) As Point

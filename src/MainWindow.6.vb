@@ -653,6 +653,7 @@ Partial Public Class MainWindow
         e.DrawLine(Pen1, pd.x, 0, pd.x, 800)
         Dim Brush1 As New SolidBrush(Inversecolor(CurrentPallette.Colourlist(0)))
         e.DrawString(Str(p), Font, Brush1, pd.x - 16, 780)
+        Pen1.Dispose() : Brush1.Dispose()
     End Sub
     Private Sub DrawHLine(ByVal e As Graphics, ByVal q As Single)
 
@@ -665,6 +666,7 @@ Partial Public Class MainWindow
         e.DrawLine(Pen1, 0, pd.y, 800, pd.y)
         Dim Brush1 As New SolidBrush(Inversecolor(CurrentPallette.Colourlist(0)))
         e.DrawString(Str(q), Font, Brush1, 4, pd.y - 16)
+        Pen1.Dispose() : Brush1.Dispose()
 
     End Sub
 
@@ -672,6 +674,7 @@ Partial Public Class MainWindow
         Dim Origin As Point = Coords2(0, 0, CurrentLocation, bmsize)
         Dim Pen1 As New Pen(Inversecolor(CurrentPallette.Colourlist(0)))
         e.DrawEllipse(Pen1, Origin.x - r, Origin.y - r, 2 * r, 2 * r)
+        Pen1.Dispose()
     End Sub
 
 

@@ -30,6 +30,7 @@ Partial Public Class MainWindow
             g.DrawLine(p, p1, p2)
             p1 = p2
         Next
+        p.Dispose()
 
     End Sub
 
@@ -51,7 +52,9 @@ Partial Public Class MainWindow
             ' is a 16-pixel band (i = 0..15 gives j = 1, i = 16 gives j = 2). With 1024 levels k =
             ' 1 and every fourth colour is shown. Ncolourlevels must be between 1 and 1024.
             j = (4 * i) \ k + 1
-            e.Graphics.DrawLine(New Pen(CurrentPallette.Colourlist(j)), i, 0, i, 32)
+            Using pen As New Pen(CurrentPallette.Colourlist(j))
+                e.Graphics.DrawLine(pen, i, 0, i, 32)
+            End Using
 
         Next
 
@@ -107,6 +110,7 @@ Partial Public Class MainWindow
                     clr = GetColour(iterations, 0, True)
                     pen = New Pen(clr)
                     e.Graphics.DrawLine(pen, n, m, n + 1, m)
+                    pen.Dispose()
                 Next
 
             Next

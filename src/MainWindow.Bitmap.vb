@@ -172,7 +172,7 @@ Partial Public Class MainWindow
                     Case CurrentLocation.DisplayOptions And 4194304 And Not (NewtonRB.Checked And MultipleColourCB.Checked)
                         col = GetColour(GetGradient(x, y), 0, False)
                     Case CurrentLocation.DisplayOptions And 32768
-                        If (buffer(x, y) And &HFFFFFF) >> 4 < NumericUpDown4.Value And Contour(x, y) Then col = Color.Black Else col = GetColour(buffer(x, y), 0, False)
+                        If (buffer(x, y) And &HFFFFFF) >> 4 < ContourLevelNUD.Value And Contour(x, y) Then col = Color.Black Else col = GetColour(buffer(x, y), 0, False)
                     Case Not PlotBasinFlag
                         col = Color.Black
                     Case Else

@@ -12,37 +12,37 @@ Partial Class MainWindow
         Me.XcoordL = New System.Windows.Forms.Label()
         Me.MagL = New System.Windows.Forms.Label()
         Me.PallettePB = New System.Windows.Forms.PictureBox()
-        Me.TrackBar1 = New System.Windows.Forms.TrackBar()
-        Me.Label6 = New System.Windows.Forms.Label()
-        Me.TrackBar2 = New System.Windows.Forms.TrackBar()
-        Me.Label7 = New System.Windows.Forms.Label()
+        Me.ColourOffsetTrackBar = New System.Windows.Forms.TrackBar()
+        Me.ColourOffsetL = New System.Windows.Forms.Label()
+        Me.ColourZoomTrackBar = New System.Windows.Forms.TrackBar()
+        Me.ColourZoomL = New System.Windows.Forms.Label()
         Me.ResetBUT = New System.Windows.Forms.Button()
         Me.LocationComboBox = New System.Windows.Forms.ComboBox()
-        Me.Button3 = New System.Windows.Forms.Button()
-        Me.Button4 = New System.Windows.Forms.Button()
-        Me.Button5 = New System.Windows.Forms.Button()
+        Me.AddLocationBUT = New System.Windows.Forms.Button()
+        Me.ReplaceLocationBUT = New System.Windows.Forms.Button()
+        Me.RemoveLocationBUT = New System.Windows.Forms.Button()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
-        Me.GroupBox2 = New System.Windows.Forms.GroupBox()
+        Me.PalletteGroupBox = New System.Windows.Forms.GroupBox()
         Me.ComplementaryCB = New System.Windows.Forms.CheckBox()
         Me.LakePB = New System.Windows.Forms.PictureBox()
         Me.Label8 = New System.Windows.Forms.Label()
         Me.PalletteComboBox = New System.Windows.Forms.ComboBox()
-        Me.Button6 = New System.Windows.Forms.Button()
-        Me.Button8 = New System.Windows.Forms.Button()
-        Me.Button7 = New System.Windows.Forms.Button()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.RemovePalletteBUT = New System.Windows.Forms.Button()
+        Me.ReplacePalletteBUT = New System.Windows.Forms.Button()
+        Me.AddPalletteBUT = New System.Windows.Forms.Button()
+        Me.EditPalletteBUT = New System.Windows.Forms.Button()
         Me.Label9 = New System.Windows.Forms.Label()
         Me.GradientCB = New System.Windows.Forms.CheckBox()
         Me.ChaosMapCB = New System.Windows.Forms.CheckBox()
-        Me.NumericUpDown4 = New System.Windows.Forms.NumericUpDown()
+        Me.ContourLevelNUD = New System.Windows.Forms.NumericUpDown()
         Me.ContoursCB = New System.Windows.Forms.CheckBox()
         Me.SmoothCB = New System.Windows.Forms.CheckBox()
         Me.EmbossedCB = New System.Windows.Forms.CheckBox()
         Me.BandedCB = New System.Windows.Forms.CheckBox()
         Me.StretchCB = New System.Windows.Forms.CheckBox()
         Me.RepeatCB = New System.Windows.Forms.CheckBox()
-        Me.Button12 = New System.Windows.Forms.Button()
-        Me.Button10 = New System.Windows.Forms.Button()
+        Me.ZeroBUT = New System.Windows.Forms.Button()
+        Me.NormaliseBUT = New System.Windows.Forms.Button()
         Me.MirrorCB = New System.Windows.Forms.CheckBox()
         Me.DepthCB = New System.Windows.Forms.CheckBox()
         Me.ThreeDimCB = New System.Windows.Forms.CheckBox()
@@ -51,17 +51,17 @@ Partial Class MainWindow
         Me.GroupBox3 = New System.Windows.Forms.GroupBox()
         Me.MaxDepthNUD = New System.Windows.Forms.NumericUpDown()
         Me.Info = New System.Windows.Forms.Label()
-        Me.Label10 = New System.Windows.Forms.Label()
+        Me.MaxDepthL = New System.Windows.Forms.Label()
         Me.YcoordL = New System.Windows.Forms.Label()
         Me.MagTB = New System.Windows.Forms.TextBox()
         Me.YcoordTB = New System.Windows.Forms.TextBox()
         Me.XcoordTB = New System.Windows.Forms.TextBox()
-        Me.Label5 = New System.Windows.Forms.Label()
+        Me.TimeL = New System.Windows.Forms.Label()
         Me.RedrawBUT = New System.Windows.Forms.Button()
         Me.LoResBUT = New System.Windows.Forms.Button()
         Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
         Me.JuliaPB = New System.Windows.Forms.PictureBox()
-        Me.Button13 = New System.Windows.Forms.Button()
+        Me.HiResBUT = New System.Windows.Forms.Button()
         Me.MandelbrotRB = New System.Windows.Forms.RadioButton()
         Me.JuliaRB = New System.Windows.Forms.RadioButton()
         Me.AlgorithmPanel = New System.Windows.Forms.GroupBox()
@@ -103,32 +103,32 @@ Partial Class MainWindow
         Me.BothcpRB = New System.Windows.Forms.RadioButton()
         Me.SecondcpRB = New System.Windows.Forms.RadioButton()
         Me.FirstcpRB = New System.Windows.Forms.RadioButton()
-        Me.ProgressBar2 = New System.Windows.Forms.ProgressBar()
+        Me.HiResProgressBar = New System.Windows.Forms.ProgressBar()
         Me.ZoomInBUT = New System.Windows.Forms.Button()
         Me.BackBUT = New System.Windows.Forms.Button()
         Me.ZoomOutBUT = New System.Windows.Forms.Button()
-        Me.ProgressBar1 = New System.Windows.Forms.ProgressBar()
+        Me.DrawingProgressBar = New System.Windows.Forms.ProgressBar()
         Me.BackgroundWorker1 = New System.ComponentModel.BackgroundWorker()
-        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
-        Me.Button14 = New System.Windows.Forms.Button()
+        Me.TitleTimer = New System.Windows.Forms.Timer(Me.components)
+        Me.HelpBUT = New System.Windows.Forms.Button()
         Me.BackgroundWorker2 = New System.ComponentModel.BackgroundWorker()
-        Me.Label3 = New System.Windows.Forms.Label()
-        Me.Label4 = New System.Windows.Forms.Label()
-        Me.RichTextBox1 = New System.Windows.Forms.RichTextBox()
-        Me.Label12 = New System.Windows.Forms.Label()
+        Me.TitleL = New System.Windows.Forms.Label()
+        Me.AuthorL = New System.Windows.Forms.Label()
+        Me.HelpTextBox = New System.Windows.Forms.RichTextBox()
+        Me.VersionL = New System.Windows.Forms.Label()
         Me.GroupBox5 = New System.Windows.Forms.GroupBox()
-        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.AppearanceOptionsPanel = New System.Windows.Forms.Panel()
         Me.BasinCB = New System.Windows.Forms.CheckBox()
         Me.RotateCB = New System.Windows.Forms.CheckBox()
-        Me.Timer2 = New System.Windows.Forms.Timer(Me.components)
+        Me.RotateTimer = New System.Windows.Forms.Timer(Me.components)
         CType(Me.MainPB, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PallettePB, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.TrackBar1, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.TrackBar2, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.ColourOffsetTrackBar, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.ColourZoomTrackBar, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.GroupBox1.SuspendLayout()
-        Me.GroupBox2.SuspendLayout()
+        Me.PalletteGroupBox.SuspendLayout()
         CType(Me.LakePB, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.NumericUpDown4, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.ContourLevelNUD, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.GroupBox3.SuspendLayout()
         CType(Me.MaxDepthNUD, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.JuliaPB, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -145,7 +145,7 @@ Partial Class MainWindow
         Me.GroupBox4.SuspendLayout()
         Me.CritPointsPanel.SuspendLayout()
         Me.GroupBox5.SuspendLayout()
-        Me.Panel1.SuspendLayout()
+        Me.AppearanceOptionsPanel.SuspendLayout()
         Me.SuspendLayout()
         '
         'MainPB
@@ -184,43 +184,43 @@ Partial Class MainWindow
         Me.PallettePB.TabIndex = 5
         Me.PallettePB.TabStop = False
         '
-        'TrackBar1
+        'ColourOffsetTrackBar
         '
-        Me.TrackBar1.LargeChange = 16
-        Me.TrackBar1.Location = New System.Drawing.Point(10, 89)
-        Me.TrackBar1.Maximum = 256
-        Me.TrackBar1.Minimum = -256
-        Me.TrackBar1.Name = "TrackBar1"
-        Me.TrackBar1.Size = New System.Drawing.Size(280, 45)
-        Me.TrackBar1.TabIndex = 10
-        Me.TrackBar1.TickFrequency = 32
+        Me.ColourOffsetTrackBar.LargeChange = 16
+        Me.ColourOffsetTrackBar.Location = New System.Drawing.Point(10, 89)
+        Me.ColourOffsetTrackBar.Maximum = 256
+        Me.ColourOffsetTrackBar.Minimum = -256
+        Me.ColourOffsetTrackBar.Name = "ColourOffsetTrackBar"
+        Me.ColourOffsetTrackBar.Size = New System.Drawing.Size(280, 45)
+        Me.ColourOffsetTrackBar.TabIndex = 10
+        Me.ColourOffsetTrackBar.TickFrequency = 32
         '
-        'Label6
+        'ColourOffsetL
         '
-        Me.Label6.AutoSize = True
-        Me.Label6.Location = New System.Drawing.Point(9, 62)
-        Me.Label6.Name = "Label6"
-        Me.Label6.Size = New System.Drawing.Size(84, 13)
-        Me.Label6.TabIndex = 11
-        Me.Label6.Text = "Colour offset = 0"
+        Me.ColourOffsetL.AutoSize = True
+        Me.ColourOffsetL.Location = New System.Drawing.Point(9, 62)
+        Me.ColourOffsetL.Name = "ColourOffsetL"
+        Me.ColourOffsetL.Size = New System.Drawing.Size(84, 13)
+        Me.ColourOffsetL.TabIndex = 11
+        Me.ColourOffsetL.Text = "Colour offset = 0"
         '
-        'TrackBar2
+        'ColourZoomTrackBar
         '
-        Me.TrackBar2.LargeChange = 1
-        Me.TrackBar2.Location = New System.Drawing.Point(10, 30)
-        Me.TrackBar2.Maximum = 20
-        Me.TrackBar2.Name = "TrackBar2"
-        Me.TrackBar2.Size = New System.Drawing.Size(280, 45)
-        Me.TrackBar2.TabIndex = 12
+        Me.ColourZoomTrackBar.LargeChange = 1
+        Me.ColourZoomTrackBar.Location = New System.Drawing.Point(10, 30)
+        Me.ColourZoomTrackBar.Maximum = 20
+        Me.ColourZoomTrackBar.Name = "ColourZoomTrackBar"
+        Me.ColourZoomTrackBar.Size = New System.Drawing.Size(280, 45)
+        Me.ColourZoomTrackBar.TabIndex = 12
         '
-        'Label7
+        'ColourZoomL
         '
-        Me.Label7.AutoSize = True
-        Me.Label7.Location = New System.Drawing.Point(12, 15)
-        Me.Label7.Name = "Label7"
-        Me.Label7.Size = New System.Drawing.Size(106, 13)
-        Me.Label7.TabIndex = 13
-        Me.Label7.Text = "Levels per colour = 1"
+        Me.ColourZoomL.AutoSize = True
+        Me.ColourZoomL.Location = New System.Drawing.Point(12, 15)
+        Me.ColourZoomL.Name = "ColourZoomL"
+        Me.ColourZoomL.Size = New System.Drawing.Size(106, 13)
+        Me.ColourZoomL.TabIndex = 13
+        Me.ColourZoomL.Text = "Levels per colour = 1"
         '
         'ResetBUT
         '
@@ -239,39 +239,39 @@ Partial Class MainWindow
         Me.LocationComboBox.Size = New System.Drawing.Size(274, 21)
         Me.LocationComboBox.TabIndex = 17
         '
-        'Button3
+        'AddLocationBUT
         '
-        Me.Button3.Location = New System.Drawing.Point(12, 47)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(67, 23)
-        Me.Button3.TabIndex = 19
-        Me.Button3.Text = "Add"
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.AddLocationBUT.Location = New System.Drawing.Point(12, 47)
+        Me.AddLocationBUT.Name = "AddLocationBUT"
+        Me.AddLocationBUT.Size = New System.Drawing.Size(67, 23)
+        Me.AddLocationBUT.TabIndex = 19
+        Me.AddLocationBUT.Text = "Add"
+        Me.AddLocationBUT.UseVisualStyleBackColor = True
         '
-        'Button4
+        'ReplaceLocationBUT
         '
-        Me.Button4.Location = New System.Drawing.Point(114, 47)
-        Me.Button4.Name = "Button4"
-        Me.Button4.Size = New System.Drawing.Size(67, 23)
-        Me.Button4.TabIndex = 20
-        Me.Button4.Text = "Replace"
-        Me.Button4.UseVisualStyleBackColor = True
+        Me.ReplaceLocationBUT.Location = New System.Drawing.Point(114, 47)
+        Me.ReplaceLocationBUT.Name = "ReplaceLocationBUT"
+        Me.ReplaceLocationBUT.Size = New System.Drawing.Size(67, 23)
+        Me.ReplaceLocationBUT.TabIndex = 20
+        Me.ReplaceLocationBUT.Text = "Replace"
+        Me.ReplaceLocationBUT.UseVisualStyleBackColor = True
         '
-        'Button5
+        'RemoveLocationBUT
         '
-        Me.Button5.Location = New System.Drawing.Point(220, 45)
-        Me.Button5.Name = "Button5"
-        Me.Button5.Size = New System.Drawing.Size(67, 23)
-        Me.Button5.TabIndex = 21
-        Me.Button5.Text = "Remove"
-        Me.Button5.UseVisualStyleBackColor = True
+        Me.RemoveLocationBUT.Location = New System.Drawing.Point(220, 45)
+        Me.RemoveLocationBUT.Name = "RemoveLocationBUT"
+        Me.RemoveLocationBUT.Size = New System.Drawing.Size(67, 23)
+        Me.RemoveLocationBUT.TabIndex = 21
+        Me.RemoveLocationBUT.Text = "Remove"
+        Me.RemoveLocationBUT.UseVisualStyleBackColor = True
         '
         'GroupBox1
         '
         Me.GroupBox1.Controls.Add(Me.LocationComboBox)
-        Me.GroupBox1.Controls.Add(Me.Button5)
-        Me.GroupBox1.Controls.Add(Me.Button3)
-        Me.GroupBox1.Controls.Add(Me.Button4)
+        Me.GroupBox1.Controls.Add(Me.RemoveLocationBUT)
+        Me.GroupBox1.Controls.Add(Me.AddLocationBUT)
+        Me.GroupBox1.Controls.Add(Me.ReplaceLocationBUT)
         Me.GroupBox1.Location = New System.Drawing.Point(833, 415)
         Me.GroupBox1.Name = "GroupBox1"
         Me.GroupBox1.Size = New System.Drawing.Size(301, 74)
@@ -279,24 +279,24 @@ Partial Class MainWindow
         Me.GroupBox1.TabStop = False
         Me.GroupBox1.Text = "Location"
         '
-        'GroupBox2
+        'PalletteGroupBox
         '
-        Me.GroupBox2.Controls.Add(Me.ComplementaryCB)
-        Me.GroupBox2.Controls.Add(Me.LakePB)
-        Me.GroupBox2.Controls.Add(Me.Label8)
-        Me.GroupBox2.Controls.Add(Me.PalletteComboBox)
-        Me.GroupBox2.Controls.Add(Me.Button6)
-        Me.GroupBox2.Controls.Add(Me.Button8)
-        Me.GroupBox2.Controls.Add(Me.PallettePB)
-        Me.GroupBox2.Controls.Add(Me.Button7)
-        Me.GroupBox2.Controls.Add(Me.Button1)
-        Me.GroupBox2.Controls.Add(Me.Label9)
-        Me.GroupBox2.Location = New System.Drawing.Point(833, 495)
-        Me.GroupBox2.Name = "GroupBox2"
-        Me.GroupBox2.Size = New System.Drawing.Size(301, 144)
-        Me.GroupBox2.TabIndex = 23
-        Me.GroupBox2.TabStop = False
-        Me.GroupBox2.Text = "Palette"
+        Me.PalletteGroupBox.Controls.Add(Me.ComplementaryCB)
+        Me.PalletteGroupBox.Controls.Add(Me.LakePB)
+        Me.PalletteGroupBox.Controls.Add(Me.Label8)
+        Me.PalletteGroupBox.Controls.Add(Me.PalletteComboBox)
+        Me.PalletteGroupBox.Controls.Add(Me.RemovePalletteBUT)
+        Me.PalletteGroupBox.Controls.Add(Me.ReplacePalletteBUT)
+        Me.PalletteGroupBox.Controls.Add(Me.PallettePB)
+        Me.PalletteGroupBox.Controls.Add(Me.AddPalletteBUT)
+        Me.PalletteGroupBox.Controls.Add(Me.EditPalletteBUT)
+        Me.PalletteGroupBox.Controls.Add(Me.Label9)
+        Me.PalletteGroupBox.Location = New System.Drawing.Point(833, 495)
+        Me.PalletteGroupBox.Name = "PalletteGroupBox"
+        Me.PalletteGroupBox.Size = New System.Drawing.Size(301, 144)
+        Me.PalletteGroupBox.TabIndex = 23
+        Me.PalletteGroupBox.TabStop = False
+        Me.PalletteGroupBox.Text = "Palette"
         '
         'ComplementaryCB
         '
@@ -334,41 +334,41 @@ Partial Class MainWindow
         Me.PalletteComboBox.Size = New System.Drawing.Size(273, 21)
         Me.PalletteComboBox.TabIndex = 15
         '
-        'Button6
+        'RemovePalletteBUT
         '
-        Me.Button6.Location = New System.Drawing.Point(220, 46)
-        Me.Button6.Name = "Button6"
-        Me.Button6.Size = New System.Drawing.Size(67, 23)
-        Me.Button6.TabIndex = 24
-        Me.Button6.Text = "Remove"
-        Me.Button6.UseVisualStyleBackColor = True
+        Me.RemovePalletteBUT.Location = New System.Drawing.Point(220, 46)
+        Me.RemovePalletteBUT.Name = "RemovePalletteBUT"
+        Me.RemovePalletteBUT.Size = New System.Drawing.Size(67, 23)
+        Me.RemovePalletteBUT.TabIndex = 24
+        Me.RemovePalletteBUT.Text = "Remove"
+        Me.RemovePalletteBUT.UseVisualStyleBackColor = True
         '
-        'Button8
+        'ReplacePalletteBUT
         '
-        Me.Button8.Location = New System.Drawing.Point(115, 46)
-        Me.Button8.Name = "Button8"
-        Me.Button8.Size = New System.Drawing.Size(67, 23)
-        Me.Button8.TabIndex = 23
-        Me.Button8.Text = "Replace"
-        Me.Button8.UseVisualStyleBackColor = True
+        Me.ReplacePalletteBUT.Location = New System.Drawing.Point(115, 46)
+        Me.ReplacePalletteBUT.Name = "ReplacePalletteBUT"
+        Me.ReplacePalletteBUT.Size = New System.Drawing.Size(67, 23)
+        Me.ReplacePalletteBUT.TabIndex = 23
+        Me.ReplacePalletteBUT.Text = "Replace"
+        Me.ReplacePalletteBUT.UseVisualStyleBackColor = True
         '
-        'Button7
+        'AddPalletteBUT
         '
-        Me.Button7.Location = New System.Drawing.Point(14, 46)
-        Me.Button7.Name = "Button7"
-        Me.Button7.Size = New System.Drawing.Size(67, 23)
-        Me.Button7.TabIndex = 22
-        Me.Button7.Text = "Add"
-        Me.Button7.UseVisualStyleBackColor = True
+        Me.AddPalletteBUT.Location = New System.Drawing.Point(14, 46)
+        Me.AddPalletteBUT.Name = "AddPalletteBUT"
+        Me.AddPalletteBUT.Size = New System.Drawing.Size(67, 23)
+        Me.AddPalletteBUT.TabIndex = 22
+        Me.AddPalletteBUT.Text = "Add"
+        Me.AddPalletteBUT.UseVisualStyleBackColor = True
         '
-        'Button1
+        'EditPalletteBUT
         '
-        Me.Button1.Location = New System.Drawing.Point(116, 117)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(67, 23)
-        Me.Button1.TabIndex = 9
-        Me.Button1.Text = "Edit"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.EditPalletteBUT.Location = New System.Drawing.Point(116, 117)
+        Me.EditPalletteBUT.Name = "EditPalletteBUT"
+        Me.EditPalletteBUT.Size = New System.Drawing.Size(67, 23)
+        Me.EditPalletteBUT.TabIndex = 9
+        Me.EditPalletteBUT.Text = "Edit"
+        Me.EditPalletteBUT.UseVisualStyleBackColor = True
         '
         'Label9
         '
@@ -399,15 +399,15 @@ Partial Class MainWindow
         Me.ChaosMapCB.Text = "Chaos map"
         Me.ChaosMapCB.UseVisualStyleBackColor = True
         '
-        'NumericUpDown4
+        'ContourLevelNUD
         '
-        Me.NumericUpDown4.Location = New System.Drawing.Point(260, 49)
-        Me.NumericUpDown4.Maximum = New Decimal(New Integer() {20, 0, 0, 0})
-        Me.NumericUpDown4.Minimum = New Decimal(New Integer() {5, 0, 0, 0})
-        Me.NumericUpDown4.Name = "NumericUpDown4"
-        Me.NumericUpDown4.Size = New System.Drawing.Size(33, 20)
-        Me.NumericUpDown4.TabIndex = 34
-        Me.NumericUpDown4.Value = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.ContourLevelNUD.Location = New System.Drawing.Point(260, 49)
+        Me.ContourLevelNUD.Maximum = New Decimal(New Integer() {20, 0, 0, 0})
+        Me.ContourLevelNUD.Minimum = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.ContourLevelNUD.Name = "ContourLevelNUD"
+        Me.ContourLevelNUD.Size = New System.Drawing.Size(33, 20)
+        Me.ContourLevelNUD.TabIndex = 34
+        Me.ContourLevelNUD.Value = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'ContoursCB
         '
@@ -470,23 +470,23 @@ Partial Class MainWindow
         Me.RepeatCB.Text = "Repeat"
         Me.RepeatCB.UseVisualStyleBackColor = True
         '
-        'Button12
+        'ZeroBUT
         '
-        Me.Button12.Location = New System.Drawing.Point(215, 57)
-        Me.Button12.Name = "Button12"
-        Me.Button12.Size = New System.Drawing.Size(67, 23)
-        Me.Button12.TabIndex = 27
-        Me.Button12.Text = "Zero"
-        Me.Button12.UseVisualStyleBackColor = True
+        Me.ZeroBUT.Location = New System.Drawing.Point(215, 57)
+        Me.ZeroBUT.Name = "ZeroBUT"
+        Me.ZeroBUT.Size = New System.Drawing.Size(67, 23)
+        Me.ZeroBUT.TabIndex = 27
+        Me.ZeroBUT.Text = "Zero"
+        Me.ZeroBUT.UseVisualStyleBackColor = True
         '
-        'Button10
+        'NormaliseBUT
         '
-        Me.Button10.Location = New System.Drawing.Point(130, 57)
-        Me.Button10.Name = "Button10"
-        Me.Button10.Size = New System.Drawing.Size(67, 23)
-        Me.Button10.TabIndex = 26
-        Me.Button10.Text = "Normalise"
-        Me.Button10.UseVisualStyleBackColor = True
+        Me.NormaliseBUT.Location = New System.Drawing.Point(130, 57)
+        Me.NormaliseBUT.Name = "NormaliseBUT"
+        Me.NormaliseBUT.Size = New System.Drawing.Size(67, 23)
+        Me.NormaliseBUT.TabIndex = 26
+        Me.NormaliseBUT.Text = "Normalise"
+        Me.NormaliseBUT.UseVisualStyleBackColor = True
         '
         'MirrorCB
         '
@@ -542,14 +542,14 @@ Partial Class MainWindow
         '
         Me.GroupBox3.Controls.Add(Me.MaxDepthNUD)
         Me.GroupBox3.Controls.Add(Me.Info)
-        Me.GroupBox3.Controls.Add(Me.Label10)
+        Me.GroupBox3.Controls.Add(Me.MaxDepthL)
         Me.GroupBox3.Controls.Add(Me.YcoordL)
         Me.GroupBox3.Controls.Add(Me.MagTB)
         Me.GroupBox3.Controls.Add(Me.YcoordTB)
         Me.GroupBox3.Controls.Add(Me.XcoordTB)
         Me.GroupBox3.Controls.Add(Me.XcoordL)
         Me.GroupBox3.Controls.Add(Me.MagL)
-        Me.GroupBox3.Controls.Add(Me.Label5)
+        Me.GroupBox3.Controls.Add(Me.TimeL)
         Me.GroupBox3.Location = New System.Drawing.Point(833, 190)
         Me.GroupBox3.Name = "GroupBox3"
         Me.GroupBox3.Size = New System.Drawing.Size(301, 109)
@@ -578,14 +578,14 @@ Partial Class MainWindow
         Me.Info.TabIndex = 30
         Me.Info.Text = "Depth ="
         '
-        'Label10
+        'MaxDepthL
         '
-        Me.Label10.AutoSize = True
-        Me.Label10.Location = New System.Drawing.Point(11, 84)
-        Me.Label10.Name = "Label10"
-        Me.Label10.Size = New System.Drawing.Size(81, 13)
-        Me.Label10.TabIndex = 28
-        Me.Label10.Text = "Max depth  2 ^ "
+        Me.MaxDepthL.AutoSize = True
+        Me.MaxDepthL.Location = New System.Drawing.Point(11, 84)
+        Me.MaxDepthL.Name = "MaxDepthL"
+        Me.MaxDepthL.Size = New System.Drawing.Size(81, 13)
+        Me.MaxDepthL.TabIndex = 28
+        Me.MaxDepthL.Text = "Max depth  2 ^ "
         '
         'YcoordL
         '
@@ -617,14 +617,14 @@ Partial Class MainWindow
         Me.XcoordTB.Size = New System.Drawing.Size(200, 20)
         Me.XcoordTB.TabIndex = 9
         '
-        'Label5
+        'TimeL
         '
-        Me.Label5.AutoSize = True
-        Me.Label5.Location = New System.Drawing.Point(241, 84)
-        Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(30, 13)
-        Me.Label5.TabIndex = 8
-        Me.Label5.Text = "Time"
+        Me.TimeL.AutoSize = True
+        Me.TimeL.Location = New System.Drawing.Point(241, 84)
+        Me.TimeL.Name = "TimeL"
+        Me.TimeL.Size = New System.Drawing.Size(30, 13)
+        Me.TimeL.TabIndex = 8
+        Me.TimeL.Text = "Time"
         '
         'RedrawBUT
         '
@@ -655,14 +655,14 @@ Partial Class MainWindow
         Me.JuliaPB.TabIndex = 29
         Me.JuliaPB.TabStop = False
         '
-        'Button13
+        'HiResBUT
         '
-        Me.Button13.Location = New System.Drawing.Point(156, 74)
-        Me.Button13.Name = "Button13"
-        Me.Button13.Size = New System.Drawing.Size(110, 23)
-        Me.Button13.TabIndex = 31
-        Me.Button13.Text = "Save Hi Res Image"
-        Me.Button13.UseVisualStyleBackColor = True
+        Me.HiResBUT.Location = New System.Drawing.Point(156, 74)
+        Me.HiResBUT.Name = "HiResBUT"
+        Me.HiResBUT.Size = New System.Drawing.Size(110, 23)
+        Me.HiResBUT.TabIndex = 31
+        Me.HiResBUT.Text = "Save Hi Res Image"
+        Me.HiResBUT.UseVisualStyleBackColor = True
         '
         'MandelbrotRB
         '
@@ -1047,13 +1047,13 @@ Partial Class MainWindow
         'GroupBox4
         '
         Me.GroupBox4.Controls.Add(Me.CritPointsPanel)
-        Me.GroupBox4.Controls.Add(Me.ProgressBar2)
+        Me.GroupBox4.Controls.Add(Me.HiResProgressBar)
         Me.GroupBox4.Controls.Add(Me.ZoomInBUT)
         Me.GroupBox4.Controls.Add(Me.BackBUT)
         Me.GroupBox4.Controls.Add(Me.ResetBUT)
         Me.GroupBox4.Controls.Add(Me.LoResBUT)
         Me.GroupBox4.Controls.Add(Me.RedrawBUT)
-        Me.GroupBox4.Controls.Add(Me.Button13)
+        Me.GroupBox4.Controls.Add(Me.HiResBUT)
         Me.GroupBox4.Controls.Add(Me.ZoomOutBUT)
         Me.GroupBox4.Location = New System.Drawing.Point(833, 305)
         Me.GroupBox4.Name = "GroupBox4"
@@ -1116,12 +1116,12 @@ Partial Class MainWindow
         Me.FirstcpRB.Text = "First CP"
         Me.FirstcpRB.UseVisualStyleBackColor = True
         '
-        'ProgressBar2
+        'HiResProgressBar
         '
-        Me.ProgressBar2.Location = New System.Drawing.Point(156, 73)
-        Me.ProgressBar2.Name = "ProgressBar2"
-        Me.ProgressBar2.Size = New System.Drawing.Size(110, 23)
-        Me.ProgressBar2.TabIndex = 43
+        Me.HiResProgressBar.Location = New System.Drawing.Point(156, 73)
+        Me.HiResProgressBar.Name = "HiResProgressBar"
+        Me.HiResProgressBar.Size = New System.Drawing.Size(110, 23)
+        Me.HiResProgressBar.TabIndex = 43
         '
         'ZoomInBUT
         '
@@ -1150,81 +1150,81 @@ Partial Class MainWindow
         Me.ZoomOutBUT.Text = "out"
         Me.ZoomOutBUT.UseVisualStyleBackColor = True
         '
-        'ProgressBar1
+        'DrawingProgressBar
         '
-        Me.ProgressBar1.Location = New System.Drawing.Point(17, 814)
-        Me.ProgressBar1.Name = "ProgressBar1"
-        Me.ProgressBar1.Size = New System.Drawing.Size(740, 23)
-        Me.ProgressBar1.TabIndex = 36
+        Me.DrawingProgressBar.Location = New System.Drawing.Point(17, 814)
+        Me.DrawingProgressBar.Name = "DrawingProgressBar"
+        Me.DrawingProgressBar.Size = New System.Drawing.Size(740, 23)
+        Me.DrawingProgressBar.TabIndex = 36
         '
-        'Button14
+        'HelpBUT
         '
-        Me.Button14.Image = CType(resources.GetObject("Button14.Image"), System.Drawing.Image)
-        Me.Button14.Location = New System.Drawing.Point(771, 20)
-        Me.Button14.Name = "Button14"
-        Me.Button14.Size = New System.Drawing.Size(32, 32)
-        Me.Button14.TabIndex = 38
-        Me.Button14.UseVisualStyleBackColor = True
+        Me.HelpBUT.Image = CType(resources.GetObject("HelpBUT.Image"), System.Drawing.Image)
+        Me.HelpBUT.Location = New System.Drawing.Point(771, 20)
+        Me.HelpBUT.Name = "HelpBUT"
+        Me.HelpBUT.Size = New System.Drawing.Size(32, 32)
+        Me.HelpBUT.TabIndex = 38
+        Me.HelpBUT.UseVisualStyleBackColor = True
         '
         'BackgroundWorker2
         '
         Me.BackgroundWorker2.WorkerReportsProgress = True
         '
-        'Label3
+        'TitleL
         '
-        Me.Label3.BackColor = System.Drawing.Color.Black
-        Me.Label3.Font = New System.Drawing.Font("Microsoft Sans Serif", 27.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label3.ForeColor = System.Drawing.Color.LightBlue
-        Me.Label3.Location = New System.Drawing.Point(493, 291)
-        Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(229, 120)
-        Me.Label3.TabIndex = 39
-        Me.Label3.Text = "Mandelbrot Explorer"
-        Me.Label3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.TitleL.BackColor = System.Drawing.Color.Black
+        Me.TitleL.Font = New System.Drawing.Font("Microsoft Sans Serif", 27.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.TitleL.ForeColor = System.Drawing.Color.LightBlue
+        Me.TitleL.Location = New System.Drawing.Point(493, 291)
+        Me.TitleL.Name = "TitleL"
+        Me.TitleL.Size = New System.Drawing.Size(229, 120)
+        Me.TitleL.TabIndex = 39
+        Me.TitleL.Text = "Mandelbrot Explorer"
+        Me.TitleL.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
-        'Label4
+        'AuthorL
         '
-        Me.Label4.AutoSize = True
-        Me.Label4.BackColor = System.Drawing.Color.Black
-        Me.Label4.Font = New System.Drawing.Font("Microsoft Sans Serif", 20.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label4.ForeColor = System.Drawing.Color.White
-        Me.Label4.Location = New System.Drawing.Point(528, 482)
-        Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(166, 31)
-        Me.Label4.TabIndex = 40
-        Me.Label4.Text = "Sam Carter"
+        Me.AuthorL.AutoSize = True
+        Me.AuthorL.BackColor = System.Drawing.Color.Black
+        Me.AuthorL.Font = New System.Drawing.Font("Microsoft Sans Serif", 20.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.AuthorL.ForeColor = System.Drawing.Color.White
+        Me.AuthorL.Location = New System.Drawing.Point(528, 482)
+        Me.AuthorL.Name = "AuthorL"
+        Me.AuthorL.Size = New System.Drawing.Size(166, 31)
+        Me.AuthorL.TabIndex = 40
+        Me.AuthorL.Text = "Sam Carter"
         '
-        'RichTextBox1
+        'HelpTextBox
         '
-        Me.RichTextBox1.Location = New System.Drawing.Point(17, 8)
-        Me.RichTextBox1.Name = "RichTextBox1"
-        Me.RichTextBox1.Size = New System.Drawing.Size(800, 800)
-        Me.RichTextBox1.TabIndex = 43
-        Me.RichTextBox1.Text = ""
+        Me.HelpTextBox.Location = New System.Drawing.Point(17, 8)
+        Me.HelpTextBox.Name = "HelpTextBox"
+        Me.HelpTextBox.Size = New System.Drawing.Size(800, 800)
+        Me.HelpTextBox.TabIndex = 43
+        Me.HelpTextBox.Text = ""
         '
-        'Label12
+        'VersionL
         '
-        Me.Label12.AutoSize = True
-        Me.Label12.BackColor = System.Drawing.Color.Black
-        Me.Label12.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label12.ForeColor = System.Drawing.Color.White
-        Me.Label12.Location = New System.Drawing.Point(566, 426)
-        Me.Label12.Name = "Label12"
-        Me.Label12.Size = New System.Drawing.Size(93, 20)
-        Me.Label12.TabIndex = 44
-        Me.Label12.Text = "Version X.X"
+        Me.VersionL.AutoSize = True
+        Me.VersionL.BackColor = System.Drawing.Color.Black
+        Me.VersionL.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.VersionL.ForeColor = System.Drawing.Color.White
+        Me.VersionL.Location = New System.Drawing.Point(566, 426)
+        Me.VersionL.Name = "VersionL"
+        Me.VersionL.Size = New System.Drawing.Size(93, 20)
+        Me.VersionL.TabIndex = 44
+        Me.VersionL.Text = "Version X.X"
         '
         'GroupBox5
         '
-        Me.GroupBox5.Controls.Add(Me.Panel1)
-        Me.GroupBox5.Controls.Add(Me.Button12)
-        Me.GroupBox5.Controls.Add(Me.Label7)
-        Me.GroupBox5.Controls.Add(Me.Label6)
+        Me.GroupBox5.Controls.Add(Me.AppearanceOptionsPanel)
+        Me.GroupBox5.Controls.Add(Me.ZeroBUT)
+        Me.GroupBox5.Controls.Add(Me.ColourZoomL)
+        Me.GroupBox5.Controls.Add(Me.ColourOffsetL)
         Me.GroupBox5.Controls.Add(Me.MirrorCB)
-        Me.GroupBox5.Controls.Add(Me.Button10)
+        Me.GroupBox5.Controls.Add(Me.NormaliseBUT)
         Me.GroupBox5.Controls.Add(Me.RepeatCB)
-        Me.GroupBox5.Controls.Add(Me.TrackBar1)
-        Me.GroupBox5.Controls.Add(Me.TrackBar2)
+        Me.GroupBox5.Controls.Add(Me.ColourOffsetTrackBar)
+        Me.GroupBox5.Controls.Add(Me.ColourZoomTrackBar)
         Me.GroupBox5.Location = New System.Drawing.Point(833, 647)
         Me.GroupBox5.Name = "GroupBox5"
         Me.GroupBox5.Size = New System.Drawing.Size(303, 188)
@@ -1232,25 +1232,25 @@ Partial Class MainWindow
         Me.GroupBox5.TabStop = False
         Me.GroupBox5.Text = "Appearance"
         '
-        'Panel1
+        'AppearanceOptionsPanel
         '
-        Me.Panel1.Controls.Add(Me.BasinCB)
-        Me.Panel1.Controls.Add(Me.RotateCB)
-        Me.Panel1.Controls.Add(Me.GradientCB)
-        Me.Panel1.Controls.Add(Me.SmoothCB)
-        Me.Panel1.Controls.Add(Me.ThreeDimCB)
-        Me.Panel1.Controls.Add(Me.LabelsCB)
-        Me.Panel1.Controls.Add(Me.ChaosMapCB)
-        Me.Panel1.Controls.Add(Me.NumericUpDown4)
-        Me.Panel1.Controls.Add(Me.DepthCB)
-        Me.Panel1.Controls.Add(Me.ContoursCB)
-        Me.Panel1.Controls.Add(Me.StretchCB)
-        Me.Panel1.Controls.Add(Me.BandedCB)
-        Me.Panel1.Controls.Add(Me.EmbossedCB)
-        Me.Panel1.Location = New System.Drawing.Point(3, 120)
-        Me.Panel1.Name = "Panel1"
-        Me.Panel1.Size = New System.Drawing.Size(297, 76)
-        Me.Panel1.TabIndex = 46
+        Me.AppearanceOptionsPanel.Controls.Add(Me.BasinCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.RotateCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.GradientCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.SmoothCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.ThreeDimCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.LabelsCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.ChaosMapCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.ContourLevelNUD)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.DepthCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.ContoursCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.StretchCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.BandedCB)
+        Me.AppearanceOptionsPanel.Controls.Add(Me.EmbossedCB)
+        Me.AppearanceOptionsPanel.Location = New System.Drawing.Point(3, 120)
+        Me.AppearanceOptionsPanel.Name = "AppearanceOptionsPanel"
+        Me.AppearanceOptionsPanel.Size = New System.Drawing.Size(297, 76)
+        Me.AppearanceOptionsPanel.TabIndex = 46
         '
         'BasinCB
         '
@@ -1278,20 +1278,20 @@ Partial Class MainWindow
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1146, 843)
         Me.Controls.Add(Me.GroupBox5)
-        Me.Controls.Add(Me.Label12)
-        Me.Controls.Add(Me.Label4)
-        Me.Controls.Add(Me.Label3)
-        Me.Controls.Add(Me.Button14)
-        Me.Controls.Add(Me.ProgressBar1)
+        Me.Controls.Add(Me.VersionL)
+        Me.Controls.Add(Me.AuthorL)
+        Me.Controls.Add(Me.TitleL)
+        Me.Controls.Add(Me.HelpBUT)
+        Me.Controls.Add(Me.DrawingProgressBar)
         Me.Controls.Add(Me.GridCB)
         Me.Controls.Add(Me.GroupBox4)
         Me.Controls.Add(Me.AlgorithmPanel)
         Me.Controls.Add(Me.JuliaPB)
         Me.Controls.Add(Me.GroupBox3)
-        Me.Controls.Add(Me.GroupBox2)
+        Me.Controls.Add(Me.PalletteGroupBox)
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.MainPB)
-        Me.Controls.Add(Me.RichTextBox1)
+        Me.Controls.Add(Me.HelpTextBox)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Fixed3D
         Me.HelpButton = True
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
@@ -1301,13 +1301,13 @@ Partial Class MainWindow
         Me.Text = "Mandelbrot Explorer"
         CType(Me.MainPB, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.PallettePB, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.TrackBar1, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.TrackBar2, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.ColourOffsetTrackBar, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.ColourZoomTrackBar, System.ComponentModel.ISupportInitialize).EndInit()
         Me.GroupBox1.ResumeLayout(False)
-        Me.GroupBox2.ResumeLayout(False)
-        Me.GroupBox2.PerformLayout()
+        Me.PalletteGroupBox.ResumeLayout(False)
+        Me.PalletteGroupBox.PerformLayout()
         CType(Me.LakePB, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.NumericUpDown4, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.ContourLevelNUD, System.ComponentModel.ISupportInitialize).EndInit()
         Me.GroupBox3.ResumeLayout(False)
         Me.GroupBox3.PerformLayout()
         CType(Me.MaxDepthNUD, System.ComponentModel.ISupportInitialize).EndInit()
@@ -1333,10 +1333,108 @@ Partial Class MainWindow
         Me.CritPointsPanel.PerformLayout()
         Me.GroupBox5.ResumeLayout(False)
         Me.GroupBox5.PerformLayout()
-        Me.Panel1.ResumeLayout(False)
-        Me.Panel1.PerformLayout()
+        Me.AppearanceOptionsPanel.ResumeLayout(False)
+        Me.AppearanceOptionsPanel.PerformLayout()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
+
+    Friend WithEvents MainPB As PictureBox
+    Friend WithEvents XcoordL As Label
+    Friend WithEvents MagL As Label
+    Friend WithEvents PallettePB As PictureBox
+    Friend WithEvents ColourOffsetTrackBar As TrackBar
+    Friend WithEvents ColourOffsetL As Label
+    Friend WithEvents ColourZoomTrackBar As TrackBar
+    Friend WithEvents ColourZoomL As Label
+    Friend WithEvents ResetBUT As Button
+    Friend WithEvents LocationComboBox As ComboBox
+    Friend WithEvents AddLocationBUT As Button
+    Friend WithEvents ReplaceLocationBUT As Button
+    Friend WithEvents RemoveLocationBUT As Button
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents PalletteGroupBox As GroupBox
+    Friend WithEvents PalletteComboBox As ComboBox
+    Friend WithEvents EditPalletteBUT As Button
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents RemovePalletteBUT As Button
+    Friend WithEvents AddPalletteBUT As Button
+    Friend WithEvents ReplacePalletteBUT As Button
+    Friend WithEvents ComplementaryCB As CheckBox
+    Friend WithEvents LoResBUT As Button
+    Friend WithEvents SaveFileDialog1 As SaveFileDialog
+    Friend WithEvents DepthCB As CheckBox
+    Friend WithEvents LakePB As PictureBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents MirrorCB As CheckBox
+    Friend WithEvents RepeatCB As CheckBox
+    Friend WithEvents NormaliseBUT As Button
+    Friend WithEvents LabelsCB As CheckBox
+    Friend WithEvents RedrawBUT As Button
+    Friend WithEvents MagTB As TextBox
+    Friend WithEvents YcoordTB As TextBox
+    Friend WithEvents XcoordTB As TextBox
+    Friend WithEvents YcoordL As Label
+    Friend WithEvents ZeroBUT As Button
+    Friend WithEvents MaxDepthL As Label
+    Friend WithEvents StretchCB As CheckBox
+    Friend WithEvents JuliaPB As PictureBox
+    Friend WithEvents BandedCB As CheckBox
+    Friend WithEvents HiResBUT As Button
+    Friend WithEvents EmbossedCB As CheckBox
+    Friend WithEvents MandelbrotRB As RadioButton
+    Friend WithEvents JuliaRB As RadioButton
+    Friend WithEvents AlgorithmPanel As GroupBox
+    Friend WithEvents AlgorithmComboBox As ComboBox
+    Friend WithEvents ryNUD As NumericUpDown
+    Friend WithEvents ryLB As Label
+    Friend WithEvents rxNUD As NumericUpDown
+    Friend WithEvents rxLB As Label
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents DrawingProgressBar As ProgressBar
+    Friend WithEvents ThreeDimCB As CheckBox
+    Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
+    Friend WithEvents TitleTimer As Timer
+    Friend WithEvents HelpBUT As Button
+    Friend WithEvents BackgroundWorker2 As System.ComponentModel.BackgroundWorker
+    Friend WithEvents TitleL As Label
+    Friend WithEvents AuthorL As Label
+    Friend WithEvents GridCB As CheckBox
+    Friend WithEvents SmoothCB As CheckBox
+    Friend WithEvents Info As Label
+    Friend WithEvents ChaosMapCB As CheckBox
+    Friend WithEvents BackBUT As Button
+    Friend WithEvents ZoomInBUT As Button
+    Friend WithEvents MaxDepthNUD As NumericUpDown
+    Friend WithEvents HiResProgressBar As ProgressBar
+    Friend WithEvents ZoomOutBUT As Button
+    Friend WithEvents BothcpRB As RadioButton
+    Friend WithEvents SecondcpRB As RadioButton
+    Friend WithEvents FirstcpRB As RadioButton
+    Friend WithEvents MultipleColourCB As CheckBox
+    Friend WithEvents HelpTextBox As RichTextBox
+    Friend WithEvents ContoursCB As CheckBox
+    Friend WithEvents ContourLevelNUD As NumericUpDown
+    Friend WithEvents VersionL As Label
+    Friend WithEvents ManJulPanel As Panel
+    Friend WithEvents HopalongRB As RadioButton
+    Friend WithEvents NewtonRB As RadioButton
+    Friend WithEvents EscapeRB As RadioButton
+    Friend WithEvents InvertCB As CheckBox
+    Friend WithEvents OXNUD As NumericUpDown
+    Friend WithEvents CountRBPanel As Panel
+    Friend WithEvents PeriodRB As RadioButton
+    Friend WithEvents EpsilonRB As RadioButton
+    Friend WithEvents ArgRB As RadioButton
+    Friend WithEvents ModRB As RadioButton
+    Friend WithEvents CountRB As RadioButton
+    Friend WithEvents SwapXYCB As CheckBox
+    Friend WithEvents FlipXCB As CheckBox
+    Friend WithEvents FlipYCB As CheckBox
+    Friend WithEvents OYNUD As NumericUpDown
+    Friend WithEvents OXLB As Label
+    Friend WithEvents OYLB As Label
+    Friend WithEvents InvertCBPanel As Panel
+    Friend WithEvents SquareCB As CheckBox
 End Class

@@ -97,24 +97,24 @@ Partial Public Class MainWindow
 
                 ' Setting a TrackBar value outside Minimum..Maximum throws, so the stored offset
                 ' is clamped first.
-                Case .ColourOffset > TrackBar1.Maximum
+                Case .ColourOffset > ColourOffsetTrackBar.Maximum
 
-                    TrackBar1.Value = TrackBar1.Maximum
+                    ColourOffsetTrackBar.Value = ColourOffsetTrackBar.Maximum
 
-                Case .ColourOffset < TrackBar1.Minimum
+                Case .ColourOffset < ColourOffsetTrackBar.Minimum
 
-                    TrackBar1.Value = TrackBar1.Minimum
+                    ColourOffsetTrackBar.Value = ColourOffsetTrackBar.Minimum
 
                 Case Else
 
-                    TrackBar1.Value = .ColourOffset
+                    ColourOffsetTrackBar.Value = .ColourOffset
 
 
             End Select
 
             ' The trackbar holds the exponent rounded to an integer, so a ColourZoom of 8 shows as
             ' 3.
-            TrackBar2.Value = CInt(Log2(.ColourZoom))
+            ColourZoomTrackBar.Value = CInt(Log2(.ColourZoom))
 
             ComplementaryCB.Checked = (.DisplayOptions And &H1) > 0
 
@@ -331,9 +331,9 @@ Partial Public Class MainWindow
     Private Sub UpdateTrackbar1()
 
         ' The offset is zeroed when it lies outside ±(levels - 1) of the new palette.
-        If TrackBar1.Value >= CurrentPallette.Ncolourlevels Or TrackBar1.Value <= -CurrentPallette.Ncolourlevels Then
+        If ColourOffsetTrackBar.Value >= CurrentPallette.Ncolourlevels Or ColourOffsetTrackBar.Value <= -CurrentPallette.Ncolourlevels Then
 
-            TrackBar1.Value = 0
+            ColourOffsetTrackBar.Value = 0
 
         End If
 
@@ -341,17 +341,17 @@ Partial Public Class MainWindow
         ' full range; 16 levels gives -15 to 15.
         If CurrentPallette.Ncolourlevels = &H400 Then
 
-            TrackBar1.Maximum = 256
-            TrackBar1.Minimum = -256
-            TrackBar1.TickFrequency = 32
-            TrackBar1.LargeChange = 1
+            ColourOffsetTrackBar.Maximum = 256
+            ColourOffsetTrackBar.Minimum = -256
+            ColourOffsetTrackBar.TickFrequency = 32
+            ColourOffsetTrackBar.LargeChange = 1
 
         Else
 
-            TrackBar1.Maximum = CurrentPallette.Ncolourlevels - 1
-            TrackBar1.Minimum = -CurrentPallette.Ncolourlevels + 1
-            TrackBar1.TickFrequency = 1
-            TrackBar1.LargeChange = 1
+            ColourOffsetTrackBar.Maximum = CurrentPallette.Ncolourlevels - 1
+            ColourOffsetTrackBar.Minimum = -CurrentPallette.Ncolourlevels + 1
+            ColourOffsetTrackBar.TickFrequency = 1
+            ColourOffsetTrackBar.LargeChange = 1
 
         End If
 
@@ -417,7 +417,7 @@ Partial Public Class MainWindow
         stopw.Reset()
         stopw.Start()
 
-        ProgressBar1.Value = 0
+        DrawingProgressBar.Value = 0
 
         If CurrentLocation.Mode = Modes.Mandelbrot Then
             If (CurrentLocation.AlgorithmOptions And &H1) <> 0 Then
@@ -668,20 +668,20 @@ Partial Public Class MainWindow
     Private Sub BackgroundWorker1_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
 
         ' The percentage starts again from 0 on each pass.
-        ProgressBar1.Value = e.ProgressPercentage
+        DrawingProgressBar.Value = e.ProgressPercentage
 
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
 
-        ProgressBar1.Value = 0
+        DrawingProgressBar.Value = 0
 
         BackgroundWorkerRunning = False
 
         RedrawBUT.Text = "Redraw"
         RedrawBUT.ForeColor = Color.Black
 
-        Label5.Text = Str(stopw.ElapsedMilliseconds) & " ms"
+        TimeL.Text = Str(stopw.ElapsedMilliseconds) & " ms"
 
         ' The running flag is cleared first so StartBackgroundWorker does not exit at once. A
         ' redraw asked for during the run is done now, over the whole bmsize square.

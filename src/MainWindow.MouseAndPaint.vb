@@ -207,11 +207,11 @@ Partial Public Class MainWindow
         Return Color.FromArgb(c.R Xor &HFF, c.G Xor &HFF, c.B Xor &HFF)
     End Function
 
-    Private Sub PictureBox1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPB.MouseClick
+    Private Sub MainPB_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPB.MouseClick
 
         If BackgroundWorkerRunning Then BackgroundWorker1.CancelAsync()
-        Label3.Hide()
-        Label4.Hide()
+        TitleL.Hide()
+        AuthorL.Hide()
         Dim clickpoint As PointD = ReverseCoords(e.X, e.Y, CurrentLocation, bmsize)
 
         If Not Dragging Then
@@ -309,13 +309,13 @@ Partial Public Class MainWindow
     End Sub
 
 
-    Private Sub PictureBox1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPB.MouseWheel
+    Private Sub MainPB_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPB.MouseWheel
 
         ' Each wheel event zooms by 1.1, whatever the size of the delta.
         Dim MagFactor As Double = 1.1
 
-        Label3.Hide()
-        Label4.Hide()
+        TitleL.Hide()
+        AuthorL.Hide()
 
         If e.Delta < 0 Then MagFactor = 1 / MagFactor
 
@@ -335,7 +335,7 @@ Partial Public Class MainWindow
     End Sub
 
 
-    Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPB.MouseDown
+    Private Sub MainPB_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPB.MouseDown
 
         ' Alt never starts a drag, so Alt-clicks reach the tracing path in MouseClick.
         If My.Computer.Keyboard.AltKeyDown Then Return
@@ -348,12 +348,12 @@ Partial Public Class MainWindow
     End Sub
 
 
-    Private Sub PictureBox1_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MainPB.MouseEnter
+    Private Sub MainPB_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MainPB.MouseEnter
         MainPB.Focus()
     End Sub
 
 
-    Private Sub PictureBox1_MouseMove(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MainPB.MouseMove
+    Private Sub MainPB_MouseMove(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MainPB.MouseMove
 
         If Not BackgroundWorkerRunning Then
 
@@ -433,7 +433,7 @@ Partial Public Class MainWindow
     End Sub
 
 
-    Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPB.MouseUp
+    Private Sub MainPB_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPB.MouseUp
 
         Dim t As Double = 0
         ' A drag let go while a drawing runs is dropped.

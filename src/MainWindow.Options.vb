@@ -83,7 +83,7 @@ Partial Public Class MainWindow
         ' Every radio button in the group fires when the choice moves, so only the newly checked
         ' one redraws. This stops the image being drawn twice.
         If sender.checked Then
-            Label10.Enabled = True
+            MaxDepthL.Enabled = True
             MaxDepthNUD.Enabled = True
             Redraw()
         End If
@@ -92,7 +92,7 @@ Partial Public Class MainWindow
 
     Private Sub PeriodRB_CheckedChanged(sender As Object, e As EventArgs) Handles PeriodRB.CheckedChanged
         If sender.checked Then
-            Label10.Enabled = False
+            MaxDepthL.Enabled = False
             MaxDepthNUD.Enabled = False
             Redraw()
             ' The palette is changed after Redraw is asked for. Period view uses 16 colours and no
@@ -100,7 +100,7 @@ Partial Public Class MainWindow
             SetupPallette("16 Colour")
             JuliaPB.Hide()
         Else
-            Label10.Enabled = True
+            MaxDepthL.Enabled = True
             MaxDepthNUD.Enabled = True
             Redraw()
             SetupPallette("Default")
@@ -115,7 +115,7 @@ Partial Public Class MainWindow
     Private Sub Options_Changed(sender As Object, e As EventArgs) Handles DepthCB.CheckedChanged, ComplementaryCB.CheckedChanged, LabelsCB.CheckedChanged, BandedCB.CheckedChanged, RepeatCB.CheckedChanged, StretchCB.CheckedChanged, MirrorCB.CheckedChanged, EmbossedCB.CheckedChanged, ThreeDimCB.CheckedChanged, ChaosMapCB.CheckedChanged, MultipleColourCB.CheckedChanged, ContoursCB.CheckedChanged, GradientCB.CheckedChanged
         If AbortInterruptFlag Then Exit Sub
         SetCurrentLocationFlags()
-        NumericUpDown4.Enabled = ContoursCB.Checked
+        ContourLevelNUD.Enabled = ContoursCB.Checked
         ' These options change only the colouring, so the image is recoloured without restarting
         ' the background worker. Nothing is done while the bitmap is locked.
         If bmplocked Then Exit Sub
@@ -125,14 +125,14 @@ Partial Public Class MainWindow
         ' Multiple colour does not use the single palette, so the palette controls are hidden and
         ' disabled.
         If MultipleColourCB.Checked Then
-            PallettePB.Hide() : GroupBox2.Enabled = False : Panel1.Enabled = False
+            PallettePB.Hide() : PalletteGroupBox.Enabled = False : AppearanceOptionsPanel.Enabled = False
         Else
-            PallettePB.Show() : GroupBox2.Enabled = True : Panel1.Enabled = True
+            PallettePB.Show() : PalletteGroupBox.Enabled = True : AppearanceOptionsPanel.Enabled = True
         End If
     End Sub
 
 
-    Private Sub NumericUpDown4_ValueChanged(sender As Object, e As EventArgs) Handles NumericUpDown4.ValueChanged
+    Private Sub ContourLevelNUD_ValueChanged(sender As Object, e As EventArgs) Handles ContourLevelNUD.ValueChanged
         If AbortInterruptFlag Or bmplocked Then Exit Sub
         RedrawBitmap()
         MainPB.Invalidate()
@@ -142,7 +142,7 @@ Partial Public Class MainWindow
     ''' <summary>
     ''' Set combobox option settings.
     ''' </summary>
-    Private Sub GridButton_CheckedChanged(sender As Object, e As EventArgs) Handles GridCB.CheckedChanged
+    Private Sub GridCB_CheckedChanged(sender As Object, e As EventArgs) Handles GridCB.CheckedChanged
         SetCurrentLocationFlags()
         ' The grid needs only a repaint, not a recompute or a recolour.
         MainPB.Invalidate()
@@ -157,7 +157,7 @@ Partial Public Class MainWindow
     ''' <summary>
     ''' Settings which require backgroundworker. Set combobox parameters.
     ''' </summary>
-    Private Sub SmoothButton_CheckedChanged(sender As Object, e As EventArgs) Handles SmoothCB.CheckedChanged
+    Private Sub SmoothCB_CheckedChanged(sender As Object, e As EventArgs) Handles SmoothCB.CheckedChanged
         If AbortInterruptFlag Then Exit Sub
         SetCurrentLocationFlags()
         ' Smoothing changes the computed values, so the whole buffer is cleared and computed
@@ -176,27 +176,27 @@ Partial Public Class MainWindow
     End Sub
 
 
-    Private Sub NormaliseButton_Click(sender As Object, e As EventArgs) Handles Button10.Click
+    Private Sub NormaliseButton_Click(sender As Object, e As EventArgs) Handles NormaliseBUT.Click
         ' UpdateTrackbar1 runs first. Setting a TrackBar Value outside Minimum..Maximum throws.
         UpdateTrackbar1()
         If CurrentPallette.Ncolourlevels = 1024 Then
             ' A 1024-level palette wraps at 256. Example: mincount 5000 gives 5000 \ 16 = 312, and
             ' 312 Mod 256 = 56.
-            TrackBar1.Value = (mincount \ 16) Mod 256
+            ColourOffsetTrackBar.Value = (mincount \ 16) Mod 256
         Else
-            TrackBar1.Value = (mincount \ 16) Mod CurrentPallette.Ncolourlevels
+            ColourOffsetTrackBar.Value = (mincount \ 16) Mod CurrentPallette.Ncolourlevels
         End If
-        CurrentLocation.ColourOffset = TrackBar1.Value
+        CurrentLocation.ColourOffset = ColourOffsetTrackBar.Value
         SetCurrentLocationFlags()
         RedrawBitmap()
         MainPB.Invalidate()
     End Sub
 
 
-    Private Sub ZeroButton_Click(sender As Object, e As EventArgs) Handles Button12.Click
+    Private Sub ZeroButton_Click(sender As Object, e As EventArgs) Handles ZeroBUT.Click
         UpdateTrackbar1()
-        TrackBar1.Value = 0
-        CurrentLocation.ColourOffset = TrackBar1.Value
+        ColourOffsetTrackBar.Value = 0
+        CurrentLocation.ColourOffset = ColourOffsetTrackBar.Value
         SetCurrentLocationFlags()
         RedrawBitmap()
         MainPB.Invalidate()
@@ -292,7 +292,7 @@ Partial Public Class MainWindow
     End Sub
 
 
-    Private Sub Dview_CheckedChanged(sender As Object, e As EventArgs) Handles ThreeDimCB.CheckedChanged
+    Private Sub ThreeDimCB_CheckedChanged(sender As Object, e As EventArgs) Handles ThreeDimCB.CheckedChanged
         ' Labels are disabled in the 3D view.
         LabelsCB.Enabled = Not ThreeDimCB.Checked
         RedrawBitmap()
@@ -453,7 +453,7 @@ Partial Public Class MainWindow
                 ' Reset controls
                 RotateCB.Enabled = False : BasinCB.Enabled = False : JuliaPB.Hide()
                 If Not AbortInterruptFlag Then AlgorithmComboBox.SelectedIndex = A And &HFF
-                Label10.Text = "Max depth  2 ^ "
+                MaxDepthL.Text = "Max depth  2 ^ "
             Case 2 'Hopalong attractor, etc.
                 AlgorithmComboBox.Items.Clear()
                 AlgorithmComboBox.Items.Add("Henon: 1 + ax² + y : bx")                      '0 'Henon
@@ -480,7 +480,7 @@ Partial Public Class MainWindow
                 ' Reset controls
                 RotateCB.Enabled = True : BasinCB.Enabled = True : JuliaPB.Hide()
                 If Not AbortInterruptFlag Then AlgorithmComboBox.SelectedIndex = A And &HFF
-                Label10.Text = "Max depth  2 ^ "
+                MaxDepthL.Text = "Max depth  2 ^ "
         End Select
         ManJulPanel.Enabled = (M = 0)
         CountRBPanel.Enabled = (M = 0)
@@ -517,8 +517,8 @@ Partial Public Class MainWindow
     Private Sub ChangeAlgorithm()
         RotateCB.Checked = False : theta = 0
         With CurrentLocation
-            Label3.Hide()
-            Label4.Hide()
+            TitleL.Hide()
+            AuthorL.Hide()
             .AlgorithmName = AlgorithmComboBox.Text
             .AlgorithmOptions = 0
             If .Mode = 1 Then .DisplayOptions = .DisplayOptions Or &H4
@@ -631,7 +631,7 @@ Partial Public Class MainWindow
     ''' <summary>
     ''' While Rotate is checked, each tick turns the attractor a step and repaints it.
     ''' </summary>
-    Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
+    Private Sub RotateTimer_Tick(sender As Object, e As EventArgs) Handles RotateTimer.Tick
         If Not RotateCB.Checked Or BackgroundWorkerRunning Then Exit Sub
         theta += 0.02
         RedrawBitmap()
@@ -643,20 +643,20 @@ Partial Public Class MainWindow
     ''' The help button brings the help text in front of the picture; the button again, or a click
     ''' on the text, puts it back behind.
     ''' </summary>
-    Private Sub HelpButton14_Click(sender As Object, e As EventArgs) Handles Button14.Click, RichTextBox1.Click
-        ShowHelp = Not ShowHelp And sender Is Button14
+    Private Sub HelpBUT_Click(sender As Object, e As EventArgs) Handles HelpBUT.Click, HelpTextBox.Click
+        ShowHelp = Not ShowHelp And sender Is HelpBUT
         If ShowHelp Then
-            RichTextBox1.BringToFront() : Button14.BringToFront()
+            HelpTextBox.BringToFront() : HelpBUT.BringToFront()
         Else
-            RichTextBox1.SendToBack()
+            HelpTextBox.SendToBack()
         End If
     End Sub
 
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+    Private Sub TitleTimer_Tick(sender As Object, e As EventArgs) Handles TitleTimer.Tick
         ' The title, author and version show over the picture only at start.
-        Label3.Hide() : Label4.Hide() : Label12.Hide()
-        Timer1.Stop()
+        TitleL.Hide() : AuthorL.Hide() : VersionL.Hide()
+        TitleTimer.Stop()
     End Sub
 
 

@@ -119,11 +119,11 @@ Partial Public Class MainWindow
     End Sub
 
 
-    Private Sub ColourOffsetTrackBar_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TrackBar1.ValueChanged
+    Private Sub ColourOffsetTrackBar_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColourOffsetTrackBar.ValueChanged
         'Change colour offset
-        CurrentLocation.ColourOffset = TrackBar1.Value
+        CurrentLocation.ColourOffset = ColourOffsetTrackBar.Value
         ' Offset and label change even while an interrupt is asserted; only the redraw is skipped.
-        Label6.Text = "Colour offset = " & Str(CurrentLocation.ColourOffset)
+        ColourOffsetL.Text = "Colour offset = " & Str(CurrentLocation.ColourOffset)
 
         'If an interrupt is asserted wait for it to be resolved
         If AbortInterruptFlag = True Then Exit Sub
@@ -134,7 +134,7 @@ Partial Public Class MainWindow
 
     End Sub
 
-    Private Sub ColourZoomTrackBar_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TrackBar2.ValueChanged
+    Private Sub ColourZoomTrackBar_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColourZoomTrackBar.ValueChanged
         'Change colour zoom
         Dim z As Double
 
@@ -142,15 +142,15 @@ Partial Public Class MainWindow
         If AbortInterruptFlag = True Then Exit Sub
 
         'New colour magnification
-        z = TrackBar2.Value - 10
+        z = ColourZoomTrackBar.Value - 10
 
         ' Trackbar value 10 gives zoom 1, and each step multiplies it by the square root of 2.
         ' Value 6 gives 0.25, shown as 4 colours per level, and value 14 gives 4.
         CurrentLocation.ColourZoom = 2 ^ (z / 2)
         If CurrentLocation.ColourZoom < 1 Then
-            Label7.Text = "Colours per level = " + Format(1 / CurrentLocation.ColourZoom, "0.00")
+            ColourZoomL.Text = "Colours per level = " + Format(1 / CurrentLocation.ColourZoom, "0.00")
         Else
-            Label7.Text = "Levels per colour = " + Format(CurrentLocation.ColourZoom, "0.00")
+            ColourZoomL.Text = "Levels per colour = " + Format(CurrentLocation.ColourZoom, "0.00")
         End If
 
         'Redraw colours with new offset and plot
@@ -185,8 +185,8 @@ Partial Public Class MainWindow
     Private Sub LocationComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LocationComboBox.SelectedIndexChanged
         'If an interrupt is asserted wait for it to be resolved
         If AbortInterruptFlag = True Then Exit Sub
-        Label3.Hide()
-        Label4.Hide()
+        TitleL.Hide()
+        AuthorL.Hide()
         For j As Integer = 0 To NLocations - 1
             If LocationList(j).Name = LocationComboBox.Text Then
                 ' The location's palette fields are copied before GotoLocation is called.
@@ -216,7 +216,7 @@ Partial Public Class MainWindow
 
     End Function
 
-    Private Sub AddButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+    Private Sub AddLocationBUT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddLocationBUT.Click
         If GetLocationNumber(LocationComboBox.Text) >= 0 Then
             MsgBox("There Is already a location With this name. Enter a different name into the Combo Box And Try again.")
             Exit Sub
@@ -232,7 +232,7 @@ Partial Public Class MainWindow
         SaveLocationFile(CurrentLocation.Mode)
     End Sub
 
-    Private Sub ReplaceButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+    Private Sub ReplaceLocationBUT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReplaceLocationBUT.Click
         'Replace a location in the location list
         Dim j As Integer
         j = GetLocationNumber(LocationComboBox.Text)
@@ -247,7 +247,7 @@ Partial Public Class MainWindow
     End Sub
 
 
-    Private Sub RemoveButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
+    Private Sub RemoveLocationBUT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveLocationBUT.Click
         'Remove a location from the list
         Dim j As Integer
 
@@ -488,7 +488,7 @@ Partial Public Class MainWindow
 
     '********* Code for PALLETTE EDITOR ************
 
-    Private Sub EditPalletteButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub EditPalletteButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditPalletteBUT.Click
         Dialog1.EditPallette = CurrentPallette
         ' The snapshot is taken before the dialog opens so that Cancel can restore it. The restore
         ' clones it again, which leaves OldPallette intact.
@@ -519,7 +519,7 @@ Partial Public Class MainWindow
 
     '*********** Load new pallette, Add, Replace, Remove, Save-----------
 
-    Private Sub AddButton7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+    Private Sub AddPalletteBUT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddPalletteBUT.Click
         If GetPalletteNumber(PalletteComboBox.Text) >= 0 Then
             MsgBox("There is already a pallette with this name. Enter a different name into the Combo Box and try again.")
             Exit Sub
@@ -535,7 +535,7 @@ Partial Public Class MainWindow
     End Sub
 
 
-    Private Sub ReplaceButton8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
+    Private Sub ReplacePalletteBUT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReplacePalletteBUT.Click
         'Replace a pallette in the pallette list
         Dim j As Integer
         j = GetPalletteNumber(PalletteComboBox.Text)
@@ -549,7 +549,7 @@ Partial Public Class MainWindow
 
     End Sub
 
-    Private Sub RemoveButton6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+    Private Sub RemovePalletteBUT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemovePalletteBUT.Click
         'Remove a pallette from the list
         Dim j As Integer
 
@@ -648,7 +648,7 @@ Partial Public Class MainWindow
 
     End Sub
 
-    Private Sub SaveHiResImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button13.Click
+    Private Sub SaveHiResImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles HiResBUT.Click
         'Save a Hi res image of the current location as a PNG
         'Current location is stored in variable HRLocation
 
@@ -674,9 +674,9 @@ Partial Public Class MainWindow
 
             ' Disabling the button prevents a second RunWorkerAsync, which throws while the worker
             ' is busy.
-            Button13.Enabled = False
-            ProgressBar2.Value = 0
-            ProgressBar2.Show()
+            HiResBUT.Enabled = False
+            HiResProgressBar.Value = 0
+            HiResProgressBar.Show()
 
             BackgroundWorker2.WorkerReportsProgress = True
             BackgroundWorker2.WorkerSupportsCancellation = False
@@ -715,7 +715,7 @@ Partial Public Class MainWindow
 
     Private Sub BackgroundWorker2_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker2.ProgressChanged
         'Update the progress bar
-        ProgressBar2.Value = e.ProgressPercentage
+        HiResProgressBar.Value = e.ProgressPercentage
     End Sub
 
 
@@ -727,8 +727,8 @@ Partial Public Class MainWindow
         ' The image is saved only after RedrawHRBitmap has converted the finished buffer.
         hrbitmap.Save(HRfilename, System.Drawing.Imaging.ImageFormat.Png)
 
-        Button13.Enabled = True
-        ProgressBar2.Hide()
+        HiResBUT.Enabled = True
+        HiResProgressBar.Hide()
 
     End Sub
 
@@ -819,7 +819,7 @@ Partial Public Class MainWindow
                         clr = GetColour(GetGradientHR(i, j), 0, False)
                     ElseIf CBool(HRLocation.DisplayOptions And DisplayOptionNumber.Contour) = True Then
                         'in contour method the pixel is black if it is on a contour
-                        If CBool(((hrbuffer(i, j) And 16777215) >> 4 < NumericUpDown4.Value) And ContourHR(i, j)) = True Then
+                        If CBool(((hrbuffer(i, j) And 16777215) >> 4 < ContourLevelNUD.Value) And ContourHR(i, j)) = True Then
                             clr = Color.Black
                         Else
                             clr = GetColour(hrbuffer(i, j), 0, False)

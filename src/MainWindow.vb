@@ -107,13 +107,13 @@ Partial Public Class MainWindow
     Friend WithEvents SwapPanel As System.Windows.Forms.Panel
     Friend WithEvents UpsilonRB As System.Windows.Forms.RadioButton
     Friend WithEvents CritPointsPanel As System.Windows.Forms.Panel
-    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents TimeL As System.Windows.Forms.Label
     Friend WithEvents GradientCB As System.Windows.Forms.CheckBox
     Friend WithEvents OverlapCB As System.Windows.Forms.CheckBox
     Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
     Friend WithEvents Label9 As System.Windows.Forms.Label
-    Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents AppearanceOptionsPanel As System.Windows.Forms.Panel
+    Friend WithEvents RotateTimer As System.Windows.Forms.Timer
     Friend WithEvents RotateCB As System.Windows.Forms.CheckBox
     Friend WithEvents BasinCB As System.Windows.Forms.CheckBox
 
@@ -125,17 +125,17 @@ Partial Public Class MainWindow
     ''' AbortInterruptFlag stays True while controls are being set up. It is cleared only after the
     ''' palettes and locations are loaded and just before the first GotoLocation.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MainWindow_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AbortInterruptFlag = True
-        Label12.Text = version
-        RichTextBox1.Rtf = My.Resources.Help
-        TrackBar2.Value = 5
+        VersionL.Text = version
+        HelpTextBox.Rtf = My.Resources.Help
+        ColourZoomTrackBar.Value = 5
         MandelbrotRB.Checked = True
         EnablecpRBs(False)
         EscapeRB.Checked = True
         AddCRB.Checked = True
         OverlapCB.Enabled = False
-        ProgressBar2.Hide()
+        HiResProgressBar.Hide()
         ' Palettes load before locations because GotoLocation copies each location's palette name,
         ' levels and control points into CurrentPallette.
         LoadPalletteFile()
@@ -149,12 +149,12 @@ Partial Public Class MainWindow
         AbortInterruptFlag = False
         ' Relies on a location named "Default" being present in the loaded location file.
         GotoLocation(GetLocationNumber("Default"))
-        ' 5000 ms makes Timer1 tick every 5 seconds. At 20 ms, Timer2 ticks about 50 times per
+        ' 5000 ms makes TitleTimer tick every 5 seconds. At 20 ms, RotateTimer ticks about 50 times per
         ' second.
-        Timer1.Interval = 5000
-        Timer1.Start()
-        Timer2.Interval = 20
-        Timer2.Start()
+        TitleTimer.Interval = 5000
+        TitleTimer.Start()
+        RotateTimer.Interval = 20
+        RotateTimer.Start()
     End Sub
 
     ''' <summary>
@@ -197,12 +197,12 @@ Partial Public Class MainWindow
             ' controls are hidden or disabled.
             If .Mode = 1 And MultipleColourCB.Checked Then
                 PallettePB.Hide()
-                GroupBox2.Enabled = False
-                Panel1.Enabled = False
+                PalletteGroupBox.Enabled = False
+                AppearanceOptionsPanel.Enabled = False
             Else
                 PallettePB.Show()
-                GroupBox2.Enabled = True
-                Panel1.Enabled = True
+                PalletteGroupBox.Enabled = True
+                AppearanceOptionsPanel.Enabled = True
             End If
         End With
         AbortInterruptFlag = False

@@ -127,24 +127,24 @@ Public Class AppearanceTests
     Public Sub ColourOffsetZoomNormaliseAndZero()
         Dim w As MainWindow = Open()
         Dim plain As Bitmap = Picture(w)
-        w.TrackBar1.Value = 40
+        w.ColourOffsetTrackBar.Value = 40
         Pump(0.5)
-        Assert.Equal("Colour offset =  40", w.Label6.Text)
+        Assert.Equal("Colour offset =  40", w.ColourOffsetL.Text)
         Assert.True(Changed(plain, Picture(w)) > 0.1)
-        w.TrackBar2.Value = 12
+        w.ColourZoomTrackBar.Value = 12
         Pump(0.5)
-        Assert.Equal("Levels per colour = 2.00", w.Label7.Text)
-        w.TrackBar2.Value = 8
+        Assert.Equal("Levels per colour = 2.00", w.ColourZoomL.Text)
+        w.ColourZoomTrackBar.Value = 8
         Pump(0.5)
-        Assert.Equal("Colours per level = 2.00", w.Label7.Text)
-        w.TrackBar2.Value = 10
-        w.Button12.PerformClick()
+        Assert.Equal("Colours per level = 2.00", w.ColourZoomL.Text)
+        w.ColourZoomTrackBar.Value = 10
+        w.ZeroBUT.PerformClick()
         Pump(0.5)
-        Assert.Equal(0, w.TrackBar1.Value)
+        Assert.Equal(0, w.ColourOffsetTrackBar.Value)
         Assert.Equal(0.0, Changed(plain, Picture(w)))
-        w.Button10.PerformClick()
+        w.NormaliseBUT.PerformClick()
         Pump(0.5)
-        Assert.NotEqual(0, w.TrackBar1.Value)
+        Assert.NotEqual(0, w.ColourOffsetTrackBar.Value)
         Assert.True(Changed(plain, Picture(w)) > 0.1)
         w.Close()
     End Sub
@@ -162,7 +162,7 @@ Public Class AppearanceTests
             ' The 3D view shows the set's colours, not a black picture.
             If box Is w.ThreeDimCB Then Assert.True(Colours(shown) > 10, "3D colours")
             If box Is w.ContoursCB Then
-                w.NumericUpDown4.Value = 20
+                w.ContourLevelNUD.Value = 20
                 Pump(0.3)
                 Assert.True(Changed(shown, Picture(w)) > 0.0005, "contour level")
             End If

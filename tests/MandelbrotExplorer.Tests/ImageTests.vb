@@ -35,13 +35,13 @@ Public Class ImageTests
     Public Sub HighResolutionPng()
         Dim name As String = Path.Combine(Path.GetTempPath(), "hires" & Guid.NewGuid().ToString("N") & ".png")
         Dim w As MainWindow = Open()
-        Answering(Sub() w.Button13.PerformClick(), SaveAs(name))
-        Assert.True(w.ProgressBar2.Visible)
+        Answering(Sub() w.HiResBUT.PerformClick(), SaveAs(name))
+        Assert.True(w.HiResProgressBar.Visible)
         Dim limit As Date = Now.AddSeconds(300)
-        Do Until w.Button13.Enabled Or Now > limit
+        Do Until w.HiResBUT.Enabled Or Now > limit
             Pump(0.2)
         Loop
-        Assert.False(w.ProgressBar2.Visible)
+        Assert.False(w.HiResProgressBar.Visible)
         Using png As New Bitmap(name)
             Assert.Equal(1600, png.Width)
             Assert.True(Colours(png) > 10)

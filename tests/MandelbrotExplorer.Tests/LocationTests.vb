@@ -20,7 +20,7 @@ Public Class LocationTests
                 WaitDrawn(w)
                 Dim spot As Bitmap = Picture(w)
                 w.LocationComboBox.Text = "Cubic spot"
-                Answering(Sub() w.Button3.PerformClick(), AddressOf CloseMessage)
+                Answering(Sub() w.AddLocationBUT.PerformClick(), AddressOf CloseMessage)
                 Assert.Contains("Cubic spot", File.ReadAllLines(EscapeFile))
                 Choose(w, "Default")
                 Assert.Equal("-0.5", w.XcoordTB.Text)
@@ -33,13 +33,13 @@ Public Class LocationTests
                 ' Replace writes the current view under the name.
                 w.ZoomOutBUT.PerformClick()
                 WaitDrawn(w)
-                Answering(Sub() w.Button4.PerformClick(), AddressOf CloseMessage)
+                Answering(Sub() w.ReplaceLocationBUT.PerformClick(), AddressOf CloseMessage)
                 Choose(w, "Default")
                 Choose(w, "Cubic spot")
                 Assert.Equal("1.5", w.MagTB.Text)
                 ' Remove takes it out of the file.
                 w.LocationComboBox.Text = "Cubic spot"
-                Answering(Sub() w.Button5.PerformClick(), AddressOf CloseMessage)
+                Answering(Sub() w.RemoveLocationBUT.PerformClick(), AddressOf CloseMessage)
                 Assert.DoesNotContain("Cubic spot", File.ReadAllLines(EscapeFile))
                 w.EscapeRB.Checked = False
                 w.NewtonRB.Checked = True
@@ -68,7 +68,7 @@ Public Class LocationTests
         KeepingFiles(
             Sub()
                 Dim w As MainWindow = Open()
-                AssertRefusals(w.LocationComboBox, w.Button3, w.Button4, w.Button5, EscapeFile)
+                AssertRefusals(w.LocationComboBox, w.AddLocationBUT, w.ReplaceLocationBUT, w.RemoveLocationBUT, EscapeFile)
                 w.Close()
             End Sub)
     End Sub

@@ -37,7 +37,7 @@ Public Class PaletteTests
                 Dim plain As Bitmap = Picture(w)
                 Dim strip As Bitmap = Picture(w.PallettePB)
                 Dim shown As New List(Of String)
-                Answering(Sub() w.Button1.PerformClick(),
+                Answering(Sub() w.EditPalletteBUT.PerformClick(),
                           Sub(f)
                               Dim d As Dialog1 = f
                               shown.Add(d.NameTB.Text & " " & d.LevelsCB.Text)
@@ -50,10 +50,10 @@ Public Class PaletteTests
                 Dim red As Bitmap = Picture(w)
                 Assert.True(Changed(plain, red) > 0.3)
                 Assert.True(Changed(strip, Picture(w.PallettePB)) > 0.3)
-                Answering(Sub() w.Button7.PerformClick(), AddressOf CloseMessage)
+                Answering(Sub() w.AddPalletteBUT.PerformClick(), AddressOf CloseMessage)
                 Assert.Contains("256:Reds", File.ReadAllLines(PaletteFile))
                 For i As Integer = 1 To 2
-                    Answering(Sub() w.Button1.PerformClick(),
+                    Answering(Sub() w.EditPalletteBUT.PerformClick(),
                               Sub(f)
                                   shown.Add(CType(f, Dialog1).NameTB.Text)
                                   CType(f, Dialog1).Cancel_Button.PerformClick()
@@ -70,20 +70,20 @@ Public Class PaletteTests
         KeepingFiles(
             Sub()
                 Dim w As MainWindow = Open()
-                AssertRefusals(w.PalletteComboBox, w.Button7, w.Button8, w.Button6, PaletteFile)
+                AssertRefusals(w.PalletteComboBox, w.AddPalletteBUT, w.ReplacePalletteBUT, w.RemovePalletteBUT, PaletteFile)
                 w.PalletteComboBox.Text = "Copy"
-                Answering(Sub() w.Button7.PerformClick(), AddressOf CloseMessage)
+                Answering(Sub() w.AddPalletteBUT.PerformClick(), AddressOf CloseMessage)
                 Assert.Contains("1024:Copy", File.ReadAllLines(PaletteFile))
                 w.PalletteComboBox.SelectedItem = "16 Colour"
                 TypeInto(w.PalletteComboBox, "Copy")
-                Answering(Sub() w.Button8.PerformClick(), AddressOf CloseMessage)
+                Answering(Sub() w.ReplacePalletteBUT.PerformClick(), AddressOf CloseMessage)
                 Assert.Contains("16:Copy", File.ReadAllLines(PaletteFile))
                 w.Close()
                 ' The list is read back at the next start.
                 w = Open()
                 Assert.Contains("Copy", w.PalletteComboBox.Items.Cast(Of String))
                 w.PalletteComboBox.Text = "Copy"
-                Answering(Sub() w.Button6.PerformClick(), AddressOf CloseMessage)
+                Answering(Sub() w.RemovePalletteBUT.PerformClick(), AddressOf CloseMessage)
                 Assert.DoesNotContain("16:Copy", File.ReadAllLines(PaletteFile))
                 Assert.DoesNotContain("Copy", w.PalletteComboBox.Items.Cast(Of String))
                 w.Close()

@@ -18,7 +18,7 @@ Module Window
         Do
             Application.DoEvents()
             Threading.Thread.Sleep(20)
-        Loop Until (w.RedrawBUT.Text = "Redraw" And w.ProgressBar1.Value = 0) Or Now > limit
+        Loop Until (w.RedrawBUT.Text = "Redraw" And w.DrawingProgressBar.Value = 0) Or Now > limit
         Application.DoEvents()
     End Sub
 

@@ -65,14 +65,14 @@ Partial Public Class MainWindow
     ''' cardioid gives 16 (period 1) and the disc round -1 gives 32. Example: p=0, q=0 gives
     ''' a1=0.0625, and 4*0.0625*(0.0625-0.25) is below 0, so the result is 16.
     ''' </summary>
-    Private Function GetPeriod2(p, q)
+    Private Function GetPeriod(p, q)
         Dim alpha, beta, alpha1, beta1, a1, a2, a3 As Double
         Dim N As Integer
         a1 = (p - 0.25) * (p - 0.25) + q * q
         'Test inside cardioid
-        If 4 * a1 * (a1 + p - 0.25) < q * q Then GetPeriod2 = 16 : Exit Function
+        If 4 * a1 * (a1 + p - 0.25) < q * q Then GetPeriod = 16 : Exit Function
         'Test inside disk period = 1 
-        If 16 * ((p + 1) * (p + 1) + q * q) < 1 Then GetPeriod2 = 32 : Exit Function
+        If 16 * ((p + 1) * (p + 1) + q * q) < 1 Then GetPeriod = 32 : Exit Function
 
         alpha = 0 : beta = 0
         N = 0
@@ -85,7 +85,7 @@ Partial Public Class MainWindow
         End While
         ' Escape and "no repeat found within 100 steps" both return 1 << 30, so the caller cannot
         ' tell them apart.
-        If a1 + a2 >= 1000 Then GetPeriod2 = 1 << 30 : Exit Function
+        If a1 + a2 >= 1000 Then GetPeriod = 1 << 30 : Exit Function
         N = 0
         alpha1 = alpha : beta1 = beta
         ' After 100 settling steps, the orbit point is kept, then the loop counts the steps until
@@ -94,9 +94,9 @@ Partial Public Class MainWindow
             alpha = a1 - a2 + p : beta = a3 + q
             a1 = alpha * alpha : a2 = beta * beta : a3 = 2 * alpha * beta
             N += 1
-            If ((alpha - alpha1) ^ 2 + (beta - beta1) ^ 2) < 0.00001 Then GetPeriod2 = N * 16 : Exit Function
+            If ((alpha - alpha1) ^ 2 + (beta - beta1) ^ 2) < 0.00001 Then GetPeriod = N * 16 : Exit Function
         End While
-        GetPeriod2 = 1 << 30
+        GetPeriod = 1 << 30
     End Function
 
     '********************************************************************************************************

@@ -53,7 +53,7 @@ Partial Public Class MainWindow
                 If periodicity Then
                     ' This returns at once. Only ICoords(0) is updated, and IcoordsLimit keeps its
                     ' previous value.
-                    Return GetPeriod2(p, q)
+                    Return GetPeriod(p, q)
 
                 ElseIf (loc.AlgorithmOptions And &H4) = 0 And CritPntsFlag > 0 And scf Then
 

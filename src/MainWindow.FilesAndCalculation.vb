@@ -696,8 +696,6 @@ Partial Public Class MainWindow
 
     Private Sub CalculatePoints(ByVal stp As Object)
 
-        temp = 0
-
         For J = 0 To bmsize - 1 Step CInt(stp)
 
             ' ReportProgress needs WorkerReportsProgress, set in StartBackgroundWorker. Row 256 of
@@ -708,7 +706,7 @@ Partial Public Class MainWindow
 
                 If buffer(I, J) < 0 Then
 
-                    buffer(I, J) = FNcalculate2(I, J, CurrentLocation, bmsize, ManJulRB.Checked)
+                    buffer(I, J) = CalculatePoint(I, J, CurrentLocation, bmsize, ManJulRB.Checked)
 
                     ' The low 24 bits are the iteration level; higher bits carry flags such as
                     ' &H40000000.
@@ -730,7 +728,7 @@ Partial Public Class MainWindow
 
     End Sub
 
-    Private Function FNcalculate2(ByVal x As Integer, ByVal y As Integer, ByVal Loc As Location, ByVal bms As Integer, ByVal ManJul As Boolean) As Integer
+    Private Function CalculatePoint(ByVal x As Integer, ByVal y As Integer, ByVal Loc As Location, ByVal bms As Integer, ByVal ManJul As Boolean) As Integer
 
         ' Stop breaks into the debugger on a zero magnification or a NaN coordinate.
         If Loc.Mag = 0 Then Stop

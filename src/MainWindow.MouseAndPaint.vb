@@ -493,8 +493,8 @@ Partial Public Class MainWindow
                     ' inside buffer, and an in-place copy would overwrite pixels before reading
                     ' them. Only the exposed strips are reset for recomputation.
                     ReDim buffer2(w, h)
-                    Copy1(0, -dragY, w, h)
-                    Copy2(0, 0, w, h)
+                    CopyFromBuffer(0, -dragY, w, h)
+                    CopyToBuffer(0, 0, w, h)
                     ResetBuffer(0, h, bmsize, -dragY)
 
                 Case dragX = 0 And dragY > 0
@@ -502,8 +502,8 @@ Partial Public Class MainWindow
                     w = bmsize
                     h = bmsize - dragY
                     ReDim buffer2(w, h)
-                    Copy1(0, 0, w, h)
-                    Copy2(0, dragY, w, h)
+                    CopyFromBuffer(0, 0, w, h)
+                    CopyToBuffer(0, dragY, w, h)
                     ResetBuffer(0, 0, bmsize, dragY)
 
                 Case dragY = 0 And dragX < 0
@@ -511,8 +511,8 @@ Partial Public Class MainWindow
                     w = bmsize + dragX
                     h = bmsize
                     ReDim buffer2(w, h)
-                    Copy1(-dragX, 0, w, h)
-                    Copy2(0, 0, w, h)
+                    CopyFromBuffer(-dragX, 0, w, h)
+                    CopyToBuffer(0, 0, w, h)
                     ResetBuffer(w, 0, -dragX, bmsize)
 
                 Case dragY = 0 And dragX > 0
@@ -520,8 +520,8 @@ Partial Public Class MainWindow
                     w = bmsize - dragX
                     h = bmsize
                     ReDim buffer2(w, h)
-                    Copy1(0, 0, w, h)
-                    Copy2(dragX, 0, w, h)
+                    CopyFromBuffer(0, 0, w, h)
+                    CopyToBuffer(dragX, 0, w, h)
                     ResetBuffer(0, 0, dragX, bmsize)
 
                 ' Example: bmsize 800 and drag (-100, -50) give w 700 and h 750. The block at
@@ -532,8 +532,8 @@ Partial Public Class MainWindow
                     w = bmsize + dragX
                     h = bmsize + dragY
                     ReDim buffer2(w, h)
-                    Copy1(-dragX, -dragY, w, h)
-                    Copy2(0, 0, w, h)
+                    CopyFromBuffer(-dragX, -dragY, w, h)
+                    CopyToBuffer(0, 0, w, h)
                     ResetBuffer(0, h, bmsize, -dragY)
                     ResetBuffer(w, 0, -dragX, h)
 
@@ -542,8 +542,8 @@ Partial Public Class MainWindow
                     w = bmsize + dragX
                     h = bmsize - dragY
                     ReDim buffer2(w, h)
-                    Copy1(-dragX, 0, w, h)
-                    Copy2(0, dragY, w, h)
+                    CopyFromBuffer(-dragX, 0, w, h)
+                    CopyToBuffer(0, dragY, w, h)
                     ResetBuffer(0, 0, bmsize, dragY)
                     ResetBuffer(w, dragY, -dragX, h)
 
@@ -552,8 +552,8 @@ Partial Public Class MainWindow
                     w = bmsize - dragX
                     h = bmsize + dragY
                     ReDim buffer2(w, h)
-                    Copy1(0, -dragY, w, h)
-                    Copy2(dragX, 0, w, h)
+                    CopyFromBuffer(0, -dragY, w, h)
+                    CopyToBuffer(dragX, 0, w, h)
                     ResetBuffer(0, h, bmsize, -dragY)
                     ResetBuffer(0, 0, dragX, h)
 
@@ -562,8 +562,8 @@ Partial Public Class MainWindow
                     w = bmsize - dragX
                     h = bmsize - dragY
                     ReDim buffer2(w, h)
-                    Copy1(0, 0, w, h)
-                    Copy2(dragX, dragY, w, h)
+                    CopyFromBuffer(0, 0, w, h)
+                    CopyToBuffer(dragX, dragY, w, h)
 
                     ResetBuffer(0, 0, bmsize, dragY)
                     ResetBuffer(0, dragY, dragX, h)
@@ -576,17 +576,17 @@ Partial Public Class MainWindow
     End Sub
 
     ''' <summary>
-    ''' Copies the w x h block at (a, b) of buffer into buffer2 at (0, 0). Copy2 writes it back at
+    ''' Copies the w x h block at (a, b) of buffer into buffer2 at (0, 0). CopyToBuffer writes it back at
     ''' (a, b). The parameters are untyped, so indexing is late-bound.
     ''' </summary>
-    Private Sub Copy1(ByVal a, ByVal b, ByVal w, ByVal h)
+    Private Sub CopyFromBuffer(ByVal a, ByVal b, ByVal w, ByVal h)
         For i As Integer = 0 To w - 1
             For j As Integer = 0 To h - 1
                 buffer2(i, j) = buffer(a + i, b + j)
             Next
         Next
     End Sub
-    Private Sub Copy2(ByVal a, ByVal b, ByVal w, ByVal h)
+    Private Sub CopyToBuffer(ByVal a, ByVal b, ByVal w, ByVal h)
         For i As Integer = 0 To w - 1
             For j As Integer = 0 To h - 1
                 buffer(a + i, b + j) = buffer2(i, j)
@@ -702,30 +702,30 @@ Partial Public Class MainWindow
                     ' custom or critical point. Each trace is capped at 100 iterations.
                     If CurrentLocation.AlgorithmOptions And 4 Then
                         Depth = (Escape(p, q, CurrentLocation.OriginX, CurrentLocation.OriginY, 100, CurrentLocation, False, False) And &HFFFFFF) >> 4
-                        PlotIterations2(g, Depth, c)
+                        PlotStoredIterations(g, Depth, c)
                     Else
                         ' CritPntsFlag 0 traces from CustomX/CustomY. Bits 1, 2 and 4 each add an
                         ' orbit from Crit1, Crit2 and Crit3.
                         If CritPntsFlag = 0 Then
                             Depth = (Escape(CurrentLocation.CustomX, CurrentLocation.CustomY, p, q, 100, CurrentLocation, False, False) And &HFFFFFF) >> 4
-                            PlotIterations2(g, Depth, c)
+                            PlotStoredIterations(g, Depth, c)
                         End If
                         If CritPntsFlag And 1 Then
                             Depth = (Escape(CurrentLocation.Crit1X, CurrentLocation.Crit1Y, p, q, 100, CurrentLocation, False, False) And &HFFFFFF) >> 4
-                            PlotIterations2(g, Depth, c)
+                            PlotStoredIterations(g, Depth, c)
                         End If
                         If CritPntsFlag And 2 Then
                             Depth = (Escape(CurrentLocation.Crit2X, CurrentLocation.Crit2Y, p, q, 100, CurrentLocation, False, False) And &HFFFFFF) >> 4
-                            PlotIterations2(g, Depth, c)
+                            PlotStoredIterations(g, Depth, c)
                         End If
                         If CritPntsFlag And 4 Then
                             Depth = (Escape(CurrentLocation.Crit3X, CurrentLocation.Crit3Y, p, q, 100, CurrentLocation, False, False) And &HFFFFFF) >> 4
-                            PlotIterations2(g, Depth, c)
+                            PlotStoredIterations(g, Depth, c)
                         End If
                     End If
                 Case 1
                     Depth = (NewtonRaphson(p, q, CurrentLocation.OriginX, CurrentLocation.OriginY, 100, CurrentLocation, False, False) And &HFFFFFF) >> 4
-                    PlotIterations2(g, Depth, c)
+                    PlotStoredIterations(g, Depth, c)
                 Case 2
             End Select
 

@@ -3,7 +3,7 @@ Partial Public Class MainWindow
 
     '********* Code for PLOT ITERATION ************
 
-    Private Sub PlotIterations2(ByVal g As Graphics, ByVal count As Integer, ByVal c As Color)
+    Private Sub PlotStoredIterations(ByVal g As Graphics, ByVal count As Integer, ByVal c As Color)
         'Does plotting of iteration count plot using GDI graphics
         Dim start, n As Integer
         Dim p As Pen = New Pen(c, 2)
@@ -489,13 +489,13 @@ Partial Public Class MainWindow
     '********* Code for PALLETTE EDITOR ************
 
     Private Sub EditPalletteButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditPalletteBUT.Click
-        Dialog1.EditPallette = CurrentPallette
+        PalletteEditor.EditPallette = CurrentPallette
         ' The snapshot is taken before the dialog opens so that Cancel can restore it. The restore
         ' clones it again, which leaves OldPallette intact.
         OldPallette = CType(CurrentPallette.Clone(), Pallette)
-        If Dialog1.ShowDialog(Me) = DialogResult.OK Then
+        If PalletteEditor.ShowDialog(Me) = DialogResult.OK Then
             'OK, if the dialog is exited with the OK button
-            CurrentPallette = Dialog1.EditPallette
+            CurrentPallette = PalletteEditor.EditPallette
             PalletteComboBox.Text = CurrentPallette.Name
             CurrentLocation.PalletteName = CurrentPallette.Name
             CurrentLocation.Ncolourlevels = CurrentPallette.Ncolourlevels
@@ -652,7 +652,7 @@ Partial Public Class MainWindow
         'Save a Hi res image of the current location as a PNG
         'Current location is stored in variable HRLocation
 
-        'set globals. FNcalculate2 calculates escape values from HRLocation into the global buffer hrbuffer
+        'set globals. CalculatePoint calculates escape values from HRLocation into the global buffer hrbuffer
         'RedrawHRBitmap converts hrbuffer to a bitmap hrbitmap which is saved to a file as PNG
 
         HRfilename = CurrentLocation.Name
@@ -704,7 +704,7 @@ Partial Public Class MainWindow
 
                 ' hrbuffer is written here on the worker thread. It is read only in
                 ' RunWorkerCompleted, which runs after DoWork has finished.
-                N = FNcalculate2(i, j, HRLocation, hrbmsize, False)
+                N = CalculatePoint(i, j, HRLocation, hrbmsize, False)
                 hrbuffer(i, j) = N
 
             Next

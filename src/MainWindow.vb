@@ -6,8 +6,6 @@ Partial Public Class MainWindow
 
     Dim version As String = "Version 4.6"
 
-    Dim temp As Integer = 0
-
     Dim AbortInterruptFlag As Boolean = True
 
     Dim maxcount, mincount As Integer

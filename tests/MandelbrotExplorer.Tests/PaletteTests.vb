@@ -39,7 +39,7 @@ Public Class PaletteTests
                 Dim shown As New List(Of String)
                 Answering(Sub() w.EditPalletteBUT.PerformClick(),
                           Sub(f)
-                              Dim d As Dialog1 = f
+                              Dim d As PalletteEditor = f
                               shown.Add(d.NameTB.Text & " " & d.LevelsCB.Text)
                               d.NameTB.Text = "Reds"
                               d.LevelsCB.Text = "256"
@@ -55,8 +55,8 @@ Public Class PaletteTests
                 For i As Integer = 1 To 2
                     Answering(Sub() w.EditPalletteBUT.PerformClick(),
                               Sub(f)
-                                  shown.Add(CType(f, Dialog1).NameTB.Text)
-                                  CType(f, Dialog1).Cancel_Button.PerformClick()
+                                  shown.Add(CType(f, PalletteEditor).NameTB.Text)
+                                  CType(f, PalletteEditor).Cancel_Button.PerformClick()
                               End Sub)
                 Next
                 Assert.Equal({"Default 1024", "Reds", "Reds"}, shown)

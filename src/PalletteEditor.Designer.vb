@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class Dialog1
+Partial Class PalletteEditor
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents NameL As Label
@@ -75,7 +75,7 @@ Partial Class Dialog1
         Me.Cancel_Button.Size = New System.Drawing.Size(75, 23)
         Me.Cancel_Button.Text = "Cancel"
         '
-        'Dialog1
+        'PalletteEditor
         '
         Me.AcceptButton = Me.OK_Button
         Me.CancelButton = Me.Cancel_Button

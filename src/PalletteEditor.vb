@@ -1,11 +1,11 @@
 ''' <summary>
 ''' The palette editor: the name, the number of levels and the control points of EditPallette.
 ''' </summary>
-Public Class Dialog1
+Public Class PalletteEditor
 
     Public EditPallette As Pallette
 
-    Private Sub Dialog1_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
+    Private Sub PalletteEditor_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         If Not Visible Then Exit Sub
         NameTB.Text = EditPallette.Name
         ' The palette strip draws only powers of two up to 1024 levels.

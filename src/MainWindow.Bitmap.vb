@@ -209,8 +209,8 @@ Partial Public Class MainWindow
         UnlockBitmap(bitmap)
         ' Labels and orbit plots are drawn through Graphics after the pixel array is released.
         Select Case CurrentLocation.Mode
-            Case 0 : DrawLobeLabels(False)
-            Case 2
+            Case Modes.Mandelbrot : DrawLobeLabels(False)
+            Case Modes.Hopalong
                 PlotHopalongIterations(CurrentPallette.IterationColour, CurrentLocation.Algorithm)
         End Select
     End Sub
@@ -298,7 +298,7 @@ Partial Public Class MainWindow
         If (CurrentLocation.DisplayOptions And 128) = 0 Then Exit Sub
         If CurrentLocation.AlgorithmOptions And 4 Then Exit Sub
         If CurrentLocation.Mag > 100 Then Exit Sub
-        If CurrentLocation.Mode <> 0 Or (CurrentLocation.Algorithm And 255) > 0 Then Exit Sub
+        If CurrentLocation.Mode <> Modes.Mandelbrot Or (CurrentLocation.Algorithm And 255) > 0 Then Exit Sub
         ' Labels are skipped when bit 1 is combined with any other option bit. Not binds looser
         ' than =, so this tests AlgorithmOptions <> 1.
         If CurrentLocation.AlgorithmOptions And 1 And Not CurrentLocation.AlgorithmOptions = 1 Then Exit Sub

@@ -435,7 +435,7 @@ Partial Public Class MainWindow
             ' Starts high so the first non-zero level replaces it.
             mincount = 1000000
 
-            If CurrentLocation.Mode = 0 Then
+            If CurrentLocation.Mode = Modes.Mandelbrot Then
                 If (CurrentLocation.AlgorithmOptions And &H4) <> 0 Then
                     UpdateLocationBoxes(True)
                     JuliaPB.Hide()

@@ -218,7 +218,7 @@ Partial Public Class MainWindow
 
             If My.Computer.Keyboard.AltKeyDown Then
                 Select Case CurrentLocation.Mode
-                    Case 0
+                    Case Modes.Mandelbrot
                         Select Case e.Button
                             Case MouseButtons.Left
                                 PlotIterations(clickpoint.x, clickpoint.y, bitmapgraphics, CurrentPallette.IterationColour)
@@ -240,14 +240,14 @@ Partial Public Class MainWindow
                                 CurrentLocation.CustomX = clickpoint.x
                                 CurrentLocation.CustomY = clickpoint.y
                         End Select
-                    Case 1
+                    Case Modes.Newton_Raphson
                         Select Case e.Button
                             Case MouseButtons.Left
                                 PlotIterations(clickpoint.x, clickpoint.y, bitmapgraphics, CurrentPallette.IterationColour)
                                 MainPB.Invalidate()
                         End Select
                         Return
-                    Case 2
+                    Case Modes.Hopalong
                         Select Case e.Button
                             Case MouseButtons.Left
                                 PlotHopalongIterations(CurrentPallette.IterationColour, CurrentLocation.Algorithm)
@@ -696,7 +696,7 @@ Partial Public Class MainWindow
         Try
             Dim Depth As Integer = 0
             Select Case CurrentLocation.Mode
-                Case 0
+                Case Modes.Mandelbrot
                     ' In the Julia view, the clicked point is the start and the main origin is the
                     ' parameter. Otherwise the click is the parameter and each orbit starts from a
                     ' custom or critical point. Each trace is capped at 100 iterations.
@@ -723,10 +723,10 @@ Partial Public Class MainWindow
                             PlotStoredIterations(g, Depth, c)
                         End If
                     End If
-                Case 1
+                Case Modes.Newton_Raphson
                     Depth = (NewtonRaphson(p, q, CurrentLocation.OriginX, CurrentLocation.OriginY, 100, CurrentLocation, False, False) And &HFFFFFF) >> 4
                     PlotStoredIterations(g, Depth, c)
-                Case 2
+                Case Modes.Hopalong
             End Select
 
         Catch ex As Exception

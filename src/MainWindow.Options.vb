@@ -237,7 +237,7 @@ Partial Public Class MainWindow
         SetCurrentLocationFlags()
         SetRvalues()
         ' Deal with Mode 0 case (Makes Use not reset)
-        If (CurrentLocation.AlgorithmOptions And &H4) And (CurrentLocation.Mode = 0) Then
+        If (CurrentLocation.AlgorithmOptions And &H4) And (CurrentLocation.Mode = Modes.Mandelbrot) Then
             juliaoriginX = Val(XcoordTB.Text) : juliaoriginY = Val(YcoordTB.Text) : juliamag = x
         Else
             CurrentLocation.OriginX = Val(XcoordTB.Text) : CurrentLocation.OriginY = Val(YcoordTB.Text)
@@ -259,7 +259,7 @@ Partial Public Class MainWindow
         ' Each click changes the magnification by a factor of 8 either way.
         Dim scale As Double = 8
         If sender Is ZoomOutBUT Then scale = 0.125
-        If (CurrentLocation.AlgorithmOptions And &H4) And (CurrentLocation.Mode = 0) Then
+        If (CurrentLocation.AlgorithmOptions And &H4) And (CurrentLocation.Mode = Modes.Mandelbrot) Then
             ' Zooming the companion view does not push onto LocationStack, so Back cannot undo it.
             juliamag *= scale : UpdateLocationBoxes(True)
         Else
@@ -399,7 +399,7 @@ Partial Public Class MainWindow
         ' Exit modes by resetting the background worker.
         If BackgroundWorkerRunning Then BackgroundWorker1.CancelAsync()
         Select Case M
-            Case 0 'Escape
+            Case Modes.Mandelbrot 'Escape
                 AlgorithmComboBox.Items.Clear()
                 AlgorithmComboBox.Items.Add("z² + C : [0]  Fast Mandelbrot")              '0
                 AlgorithmComboBox.Items.Add("z^R : [0] (Power Mandelbrot")                '1
@@ -419,7 +419,7 @@ Partial Public Class MainWindow
                 AlgorithmComboBox.Items.Add("Collatz fractal")                            'F
                 AlgorithmComboBox.Items.Add("Rational Polynomial")                        'G... etc.
                 ' Reset Location class
-                CurrentLocation.Mode = 0
+                CurrentLocation.Mode = Modes.Mandelbrot
                 CurrentLocation.Algorithm = A
                 LoadLocationFile(0)
                 ' Reset controls
@@ -428,7 +428,7 @@ Partial Public Class MainWindow
                 ' numbers, and A And &HFF must be less than the item count. Setting the index
                 ' fires ChangeSelectedAlgorithm unless AbortInterruptFlag is set.
                 If Not AbortInterruptFlag Then AlgorithmComboBox.SelectedIndex = A And &HFF
-            Case 1 'Newton's method
+            Case Modes.Newton_Raphson 'Newton's method
                 AlgorithmComboBox.Items.Clear()
                 AlgorithmComboBox.Items.Add("z³ = R (Cube roots of R)")                  '0
                 AlgorithmComboBox.Items.Add("z^R = 1 (Complex roots of unity)")          '1
@@ -447,14 +447,14 @@ Partial Public Class MainWindow
                 AlgorithmComboBox.Items.Add("tan(z^N - 1) = 0 (roots of unity)")         'E
                 AlgorithmComboBox.Items.Add("exp(z^N - 1) = 1 (roots of unity)")         'F ... etc.
                 ' Reset Location class
-                CurrentLocation.Mode = 1
+                CurrentLocation.Mode = Modes.Newton_Raphson
                 CurrentLocation.Algorithm = A
                 LoadLocationFile(1)
                 ' Reset controls
                 RotateCB.Enabled = False : BasinCB.Enabled = False : JuliaPB.Hide()
                 If Not AbortInterruptFlag Then AlgorithmComboBox.SelectedIndex = A And &HFF
                 MaxDepthL.Text = "Max depth  2 ^ "
-            Case 2 'Hopalong attractor, etc.
+            Case Modes.Hopalong 'Hopalong attractor, etc.
                 AlgorithmComboBox.Items.Clear()
                 AlgorithmComboBox.Items.Add("Henon: 1 + ax² + y : bx")                      '0 'Henon
                 AlgorithmComboBox.Items.Add("Duffing: ax + by - x³ : x")                    '1 'Duffing
@@ -474,7 +474,7 @@ Partial Public Class MainWindow
                 AlgorithmComboBox.Items.Add("Saddle: x' = x(ax² + by²) : y' = c + dy - x²")  'F
                 AlgorithmComboBox.Items.Add("Swan: x' = x(1 + ay + by²) : y' = 0.3 + y(c + dy + x²)")   '10
                 ' Reset Location class
-                CurrentLocation.Mode = 2
+                CurrentLocation.Mode = Modes.Hopalong
                 CurrentLocation.Algorithm = A ' Which may or may not be zero.
                 LoadLocationFile(2)
                 ' Reset controls
@@ -521,7 +521,7 @@ Partial Public Class MainWindow
             AuthorL.Hide()
             .AlgorithmName = AlgorithmComboBox.Text
             .AlgorithmOptions = 0
-            If .Mode = 1 Then .DisplayOptions = .DisplayOptions Or &H4
+            If .Mode = Modes.Newton_Raphson Then .DisplayOptions = .DisplayOptions Or &H4
             ResetAlgorithm(.Mode, .Algorithm)
         End With
         Redraw()
@@ -550,7 +550,7 @@ Partial Public Class MainWindow
             ' UpdateLocationBoxes shows the depth as a power of two, so it must not be 0.
             .DepthLimit = CInt(2 ^ MaxDepthNUD.Value)
             Select Case M
-                Case 0 'Escape: R = A + iB, and C + iD is added to c
+                Case Modes.Mandelbrot 'Escape: R = A + iB, and C + iD is added to c
                     Select Case A And &HFF
                         Case 0 : .OriginX = -0.5
                         Case 1 : .ParameterA = 3
@@ -574,7 +574,7 @@ Partial Public Class MainWindow
                             K2 = New Single() {0, 0, 3, 0, 0, 0}
                             .Mag = 0.005
                     End Select
-                Case 1 'N-R: R, S, T, N, M as each formula reads A to C; D twists the step
+                Case Modes.Newton_Raphson 'N-R: R, S, T, N, M as each formula reads A to C; D twists the step
                     Select Case A And &HFF
                         Case 0 : .ParameterA = 1
                         Case 1 : .ParameterA = 4
@@ -590,7 +590,7 @@ Partial Public Class MainWindow
                         Case 13, 15 : .ParameterA = 3
                         Case 14 : .ParameterA = 2
                     End Select
-                Case 2 'Hopalong: a, b, c, d
+                Case Modes.Hopalong 'Hopalong: a, b, c, d
                     Select Case A And &HFF
                         Case 0 : .ParameterA = -1.4 : .ParameterB = 0.3 : .Mag = 1.3
                         Case 1 : .ParameterA = 2.75 : .ParameterB = -0.2

@@ -838,7 +838,7 @@ Partial Public Class MainWindow
         End If
 
 
-        If HRLocation.Mode = 2 Then
+        If HRLocation.Mode = Modes.Hopalong Then
             'Hopalong map
 
             Dim p As Point

@@ -174,7 +174,7 @@ Partial Public Class MainWindow
         With CurrentLocation
             ' Comparisons give Booleans here, so And is a logical test: the panel is enabled only
             ' in mode 0 with an algorithm above 0.
-            AddTimesPanel.Enabled = .Mode = 0 And .Algorithm > 0
+            AddTimesPanel.Enabled = .Mode = Modes.Mandelbrot And .Algorithm > 0
             GetRvalues()
             GetCurrentLocationFlags()
             ' Only the low 8 bits of Algorithm choose the combo entry. For example, 258 And 255
@@ -193,7 +193,7 @@ Partial Public Class MainWindow
             SetColourList()
             ' Mode 1 with multiple colours uses no single palette, so the palette preview and its
             ' controls are hidden or disabled.
-            If .Mode = 1 And MultipleColourCB.Checked Then
+            If .Mode = Modes.Newton_Raphson And MultipleColourCB.Checked Then
                 PallettePB.Hide()
                 PalletteGroupBox.Enabled = False
                 AppearanceOptionsPanel.Enabled = False

@@ -576,8 +576,8 @@ Partial Public Class MainWindow
     End Sub
 
     ''' <summary>
-    ''' Copies the w x h block at (a, b) of buffer into buffer2 at (0, 0). CopyToBuffer writes it back at
-    ''' (a, b). The parameters are untyped, so indexing is late-bound.
+    ''' Copies the w x h block at (a, b) of buffer into buffer2 at (0, 0). CopyToBuffer writes it
+    ''' back at (a, b). The parameters are untyped, so indexing is late-bound.
     ''' </summary>
     Private Sub CopyFromBuffer(ByVal a, ByVal b, ByVal w, ByVal h)
         For i As Integer = 0 To w - 1

@@ -147,8 +147,8 @@ Partial Public Class MainWindow
         AbortInterruptFlag = False
         ' Relies on a location named "Default" being present in the loaded location file.
         GotoLocation(GetLocationNumber("Default"))
-        ' 5000 ms makes TitleTimer tick every 5 seconds. At 20 ms, RotateTimer ticks about 50 times per
-        ' second.
+        ' 5000 ms makes TitleTimer tick every 5 seconds. At 20 ms, RotateTimer ticks about 50 times
+        ' per second.
         TitleTimer.Interval = 5000
         TitleTimer.Start()
         RotateTimer.Interval = 20
